@@ -145,7 +145,7 @@ Partial Public Class ConstructionToolItem
     ''' <summary>
     ''' Copies through CopyStepInfo, so the clone's caption is looked up again.
     ''' </summary>
-    Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
+    Private Function CloneMe() As Object Implements ICloneable.Clone
         Dim pItemCopy As ConstructionToolItem = New ConstructionToolItem
         pItemCopy.CopyStepInfo(Me)
         Return pItemCopy

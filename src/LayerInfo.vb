@@ -473,7 +473,7 @@ Partial Public Class LayerInfo
 
 #Region "ICloneable Members"
 
-    Private Function Clone1() As Object Implements System.ICloneable.Clone
+    Private Function CloneMe() As Object Implements System.ICloneable.Clone
         ' ICloneable.Clone builds its copy through the copy constructor.
         Return New LayerInfo(Me)
     End Function

@@ -9,6 +9,7 @@
 ''' -----------------------------------------------------------------------------
 Partial Public Class LayerInfoEventArgs
     Inherits EventArgs
+    Private mpSteplayerInfo As StepLayerInfo
 
 
     ''' -----------------------------------------------------------------------------

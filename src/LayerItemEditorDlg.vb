@@ -13,6 +13,8 @@ Partial Public Class LayerItemEditorDlg
         eSettingAllSnapping
     End Enum
     Private mbUsingClassicSnapping As Boolean
+    Private mpOrigSelLayerInfo As StepLayerInfo
+    Private mpSelStepLayerInfo As StepLayerInfo
     Public Event TAFormClosing(ByVal sender As Object, ByVal e As LayerInfoEventArgs)
 
     Public Sub New()
@@ -83,7 +85,7 @@ Partial Public Class LayerItemEditorDlg
     Private Sub LayerItemEditorDlg_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Only OK stores the checked layers. On cancel the event still fires, carrying whatever
         ' mpSelStepLayerInfo already holds.
-        If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+        If Me.DialogResult = System.Windows.Forms.DialogResult.OK Then
             PreserveSelectedInfo()
         End If
         'Fire the event back even if canceled
@@ -248,12 +250,12 @@ Partial Public Class LayerItemEditorDlg
 
         ElseIf btn Is btnOk Then
 
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
 
         ElseIf btn Is btnCancel Then
 
-            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
             Me.Close()
 
         End If
@@ -277,7 +279,7 @@ Partial Public Class LayerItemEditorDlg
 
     End Sub
 
-    Public Sub InitializeStepLayerSelections(ByVal sli As Common.StepLayerInfo)
+    Public Sub InitializeStepLayerSelections(ByVal sli As StepLayerInfo)
         If sli Is Nothing = True Then
             Exit Sub
         End If
@@ -402,10 +404,10 @@ Partial Public Class LayerItemEditorDlg
         ' The grid shows only the properties that carry the given attribute, so the snapping
         ' fields depend on the snapping mode.
         If mbUsingClassicSnapping Then
-            Dim [lib]() As System.Attribute = {New Common.ClassicSnappingAttribute()}
+            Dim [lib]() As System.Attribute = {New ClassicSnappingAttribute()}
             attributes = New System.ComponentModel.AttributeCollection([lib])
         Else
-            Dim [lib]() As System.Attribute = {New Common.AlwaysVisibleAttribute()}
+            Dim [lib]() As System.Attribute = {New AlwaysVisibleAttribute()}
             attributes = New System.ComponentModel.AttributeCollection([lib])
         End If
 

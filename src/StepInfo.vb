@@ -1797,7 +1797,7 @@ Partial Public Class StepInfo
 
 #End Region
 
-  Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
+  Private Function CloneMe() As Object Implements ICloneable.Clone
     ' Goes through the copy constructor, so the clone has a new Id and CompareTo never returns 0
     ' for it and the original.
     Return New StepInfo(Me)

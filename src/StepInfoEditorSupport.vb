@@ -287,7 +287,7 @@ Partial Public Class DescriptionItem
   '********************************************************************************
   'Implement your own complete interface, even if you don't need all items. Don't
   'call internal implementation from within the public interface!!!
-  Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone
+  Private Function CloneMe() As Object Implements System.ICloneable.Clone
     Return New DescriptionItem(Me)
   End Function
 

@@ -9,6 +9,7 @@ Imports System.Collections
 , Editor(GetType(LayerItemEditor), GetType(UITypeEditor))> _
 Partial Public Class StepLayerInfo
     Inherits StepPropertyHlpr
+    Private msDataFrameName As String
 
 #Region "Constructors"
     Public Sub New()

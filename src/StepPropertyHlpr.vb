@@ -6,6 +6,7 @@ Imports System.Collections
 <Serializable()> _
 Partial Public MustInherit Class StepPropertyHlpr
     Implements ICloneable
+    Private marrItemInfo As ArrayList
 #Region "Constructors"
     Public Sub New()
         MyBase.New()

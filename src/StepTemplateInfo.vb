@@ -175,7 +175,7 @@ Partial Public Class StepTemplateInfo
 #End Region
 
 #Region "ICloneable interface"
-	Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
+	Private Function CloneMe() As Object Implements ICloneable.Clone
 		Return New StepTemplateInfo(Me)
     End Function
 

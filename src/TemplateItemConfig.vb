@@ -49,6 +49,16 @@ Partial Public Class TemplateItemConfig
 
 #Region "IStepInfoConfig Members"
 
+    ''' <summary>
+    ''' Reads what WriteToConfigXMLString writes: templatename and, when not empty, the tool Guid.
+    ''' </summary>
+    Public Overridable Sub PopulateFromConfigXmlNode(ByVal pNode As XmlNode) Implements IStepInfoConfig.PopulateFromConfigXmlNode
+        msName = pNode.SelectSingleNode("templatename").InnerText.Trim.Replace("&", "")
+        Dim pTool As XmlNode = pNode.SelectSingleNode("tool")
+        mgDefaultTool = System.Guid.Empty
+        If pTool IsNot Nothing AndAlso pTool.InnerText.Trim.Length > 0 Then mgDefaultTool = New System.Guid(pTool.InnerText.Trim)
+    End Sub
+
     Public Sub WriteToConfigXMLString(ByVal sBuf As System.Text.StringBuilder, ByVal sIndent As String) Implements IStepInfoConfig.WriteToConfigXMLString
         Dim bldr As StringBuilder = New System.Text.StringBuilder
         Dim xmlDoc As XmlDocument = New System.Xml.XmlDocument()

@@ -1,0 +1,30 @@
+Imports System.Text
+Imports Esri.Apf.Apps.TaskAssistantSDK
+
+Public Class StepInfoTests
+
+    Friend Shared Function Node(ByVal sXml As String) As XmlNode
+        Dim pDoc As New XmlDocument
+        pDoc.LoadXml(sXml)
+        Return pDoc.DocumentElement
+    End Function
+
+    <Fact>
+    Public Sub ReadsAStepFromWorkflowXmlAndWritesItBack()
+        Dim pStep As New StepInfo(Node("<task_step><name>Digitize poles</name><description>Add the poles</description>" &
+            "<dataframe>Layers</dataframe><edit_task>Create New Feature</edit_task>" &
+            "<arcmapcmditem>esriArcMapUI.ZoomInTool;Tools</arcmapcmditem><arcmapgpitem>Analysis Tools;Buffer</arcmapgpitem></task_step>"))
+
+        Dim sBuf As New StringBuilder
+        pStep.WriteToWorkflowXMLString(sBuf, False, "")
+        Dim pBack As XmlNode = Node("<task_step>" & sBuf.ToString & "</task_step>")
+
+        Assert.Equal("Digitize poles", pBack.SelectSingleNode("name").InnerText)
+        Assert.Equal("Add the poles", pBack.SelectSingleNode("description").InnerText)
+        Assert.Equal("Layers", pBack.SelectSingleNode("dataframe").InnerText)
+        Assert.Equal("Create New Feature", pBack.SelectSingleNode("edit_task").InnerText)
+        Assert.Equal("esriArcMapUI.ZoomInTool;Tools", pBack.SelectSingleNode("arcmapcmditem").InnerText.Trim)
+        Assert.Equal("Analysis Tools;Buffer", pBack.SelectSingleNode("arcmapgpitem").InnerText.Trim)
+    End Sub
+
+End Class
