@@ -839,15 +839,16 @@ Partial Public Class StepInfo
         'if setting to readonly, also need to take away the
         'editor type for the item
         Dim ra As ReadOnlyAttribute = dscr.Attributes(GetType(ReadOnlyAttribute))
-        ' ReadOnlyAttribute has no setter, so its private isReadOnly field is written through
-        ' reflection. The descriptors come from TypeDescriptor.GetProperties on the type, so the
+        ' ReadOnlyAttribute has no setter, so its private isReadOnly field (Mono's
+        ' <IsReadOnly>k__BackingField) is written through reflection. The descriptors come from TypeDescriptor.GetProperties on the type, so the
         ' change reaches every StepInfo shown in a grid, not only this one.
-        Dim ranowfield As Reflection.FieldInfo = ra.GetType().GetField("isReadOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim ranowfield As Reflection.FieldInfo = If(ra.GetType().GetField("isReadOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ra.GetType().GetField("<IsReadOnly>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
         ranowfield.SetValue(ra, Not mbCanEditStep)
 
         Dim ea As EditorAttribute = dscr.Attributes(GetType(EditorAttribute))
         If Not ea Is Nothing Then
-          Dim trt As Reflection.FieldInfo = ea.GetType().GetField("typeName", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+          ' Mono keeps the editor type name in <EditorTypeName>k__BackingField.
+          Dim trt As Reflection.FieldInfo = If(ea.GetType().GetField("typeName", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ea.GetType().GetField("<EditorTypeName>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
           ' Records the current editor type name under the property name before it may be
           ' replaced. The restore branch below reads this record back.
           StepInfoEditorAttributes.Instance.AddEditorAttribute(dscr.Name, trt.GetValue(ea).ToString())

@@ -448,9 +448,9 @@ Public Class StepInfoStyle
         For Each prop As PropertyDescriptor In props
             If prop.Attributes.Contains(New BrowsableAttribute(True)) Then
                 Dim attrib As ReadOnlyAttribute = CType(prop.Attributes(GetType(ReadOnlyAttribute)), ReadOnlyAttribute)
-                ' Relies on the private isReadOnly field of ReadOnlyAttribute, since the attribute
-                ' has no public setter.
-                Dim fieldInfo As Reflection.FieldInfo = attrib.GetType.GetField("isReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                ' Relies on the private isReadOnly field of ReadOnlyAttribute (Mono's
+                ' <IsReadOnly>k__BackingField), since the attribute has no public setter.
+                Dim fieldInfo As Reflection.FieldInfo = If(attrib.GetType.GetField("isReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), attrib.GetType.GetField("<IsReadOnly>k__BackingField", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance))
                 fieldInfo.SetValue(attrib, (mbIsReserved))
             End If
         Next

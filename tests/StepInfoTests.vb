@@ -27,4 +27,19 @@ Public Class StepInfoTests
         Assert.Equal("Analysis Tools;Buffer", pBack.SelectSingleNode("arcmapgpitem").InnerText.Trim)
     End Sub
 
+    <Fact>
+    Public Sub ReadOnlyStepShowsItsPropertiesReadOnlyWithoutEditors()
+        Dim pStep As New StepInfo("Digitize poles")
+        pStep.ReadOnly = True
+        pStep.UpdatePropertyGridAttributes()
+        Dim pProp As System.ComponentModel.PropertyDescriptor = System.ComponentModel.TypeDescriptor.GetProperties(pStep)("EditTask")
+        Assert.True(pProp.IsReadOnly)
+        Assert.IsNotType(Of EditTaskEditor)(pProp.GetEditor(GetType(System.Drawing.Design.UITypeEditor)))
+        pStep.ReadOnly = False
+        pStep.UpdatePropertyGridAttributes()
+        pProp = System.ComponentModel.TypeDescriptor.GetProperties(pStep)("EditTask")
+        Assert.False(pProp.IsReadOnly)
+        Assert.IsType(Of EditTaskEditor)(pProp.GetEditor(GetType(System.Drawing.Design.UITypeEditor)))
+    End Sub
+
 End Class
