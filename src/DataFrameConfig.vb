@@ -28,6 +28,11 @@ Public Class DataFrameConfig
         mHashTable = New Hashtable
     End Sub
 
+    Public Sub New(ByVal xmlConfig As XmlNode)
+        mHashTable = New Hashtable
+        PopulateFromConfigXmlNode(xmlConfig)
+    End Sub
+
     Public ReadOnly Property DataFrameName() As String
         Get
             Return msName
