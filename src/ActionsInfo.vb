@@ -395,7 +395,7 @@ Public Class ConstructionToolItemConfig
     End Sub
 
     Public Shadows Function Clone() As ConstructionToolItemConfig
-        Return Me.CloneMe()
+        Return New ConstructionToolItemConfig(Me)
     End Function
 
 End Class

@@ -4,11 +4,11 @@ Imports Esri.Apf
 Public Class CompositeTemplateItemConfig
     Inherits TemplateItemConfig
 
-    Private msTemplates As New System.Collections.Specialized.StringCollection
+    Private msTemplates As System.Collections.Specialized.StringCollection
 
     Public Sub New(ByVal sTemplateName As String, ByVal gTool As Guid, ByVal sTemplates As Collections.Specialized.StringCollection)
         MyBase.New(sTemplateName, gTool)
-        Me.msTemplates.Clear()
+        Me.msTemplates = New System.Collections.Specialized.StringCollection
         For Each sTemplate As String In sTemplates
             ' Ampersands are stripped from every name given here, so the stored list never
             ' holds an "&".
@@ -28,12 +28,12 @@ Public Class CompositeTemplateItemConfig
 
 
     ''' <summary>
-    ''' This is Shadows, not Overrides: a call made through a TemplateItemConfig reference runs
-    ''' the base version and leaves the template list untouched.
+    ''' Runs from the base constructor, before this class's field initializers would, so the list
+    ''' is created here.
     ''' </summary>
-    Public Shadows Sub PopulateFromConfigXmlNode(ByVal pNode As XmlNode)
+    Public Overrides Sub PopulateFromConfigXmlNode(ByVal pNode As XmlNode)
         MyBase.PopulateFromConfigXmlNode(pNode)
-        Me.msTemplates.Clear()
+        Me.msTemplates = New System.Collections.Specialized.StringCollection
         ' Each <template> child becomes one trimmed entry; with none the list stays empty.
         Dim nList As XmlNodeList = pNode.SelectNodes("template")
         If nList.Count > 0 Then
@@ -44,7 +44,7 @@ Public Class CompositeTemplateItemConfig
         End If
     End Sub
 
-    Public Sub WriteToConfigXMLString(ByVal sBuf As System.Text.StringBuilder, ByVal sIndent As String)
+    Public Overrides Sub WriteToConfigXMLString(ByVal sBuf As System.Text.StringBuilder, ByVal sIndent As String)
         Dim sWriteBuf As New System.Text.StringBuilder
         Dim tempDom As XmlDocument = New XmlDocument()
         Try

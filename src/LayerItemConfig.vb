@@ -13,7 +13,7 @@ Public Class LayerItemConfig
     ''' </summary>
     Private msName As String
     Private msType As String
-    Private msShapeType As String
+    Private msShapeType As String = ""
     Private mTemplates As New ArrayList
     ''' <summary>
     ''' Keyed by composite template object. Each value is a StringCollection of the child template
@@ -88,7 +88,7 @@ Public Class LayerItemConfig
         Dim itm As TemplateItemConfig, i As Integer = 0, bIsFound As Boolean = False
 
         For Each itm In mTemplates
-            If itm.TemplateName.ToLower.CompareTo(sTemplateName.ToLower) = 0 And itm.DefaultToolGuidAsString.ToLower.CompareTo(tool.ToString.ToLower) = 0 Then
+            If itm.TemplateName.ToLower.CompareTo(sTemplateName.ToLower) = 0 And itm.DefaultToolGuid.Equals(tool) Then
                 bIsFound = True
                 Exit For
             End If

@@ -5,6 +5,7 @@ Imports System.Xml
 ''' <summary>
 ''' This object represents a collection of Snap Agents
 ''' </summary>
+<Serializable()> _
 Public Class SnapAgentInfoCollection
     Inherits CollectionBase
     Implements ICustomTypeDescriptor

@@ -5,6 +5,7 @@ Imports System.Xml
 ''' This object represents a command item for snapping.
 ''' It is a specialization of snap agent info
 ''' </summary>
+<Serializable()> _
 Public Class SnapCommandItem
     Inherits SnapAgentInfo
 

@@ -4,6 +4,7 @@ Imports System.Xml
 ''' <summary>
 ''' This class represents a collection of SnapCommandItem objects
 ''' </summary>
+<Serializable()> _
 Public Class SnapCommandItemCollection
     Inherits SnapAgentInfoCollection
 

@@ -134,7 +134,7 @@ Public Class StepConfiguration
     Public Sub AddSnapAgentCategory(ByVal configSnapAgentCat As SnapAgentCategoryConfig) Implements IStepConfiguration.AddSnapAgentCategory
         Dim snapAgentCategoryConfig As SnapAgentCategoryConfig
         If mdictSnapAgents.Contains(CheckItemCat(configSnapAgentCat.Category, "")) = False Then
-            mdictSnapAgents.Add(configSnapAgentCat.Category, configSnapAgentCat)
+            mdictSnapAgents.Add(CheckItemCat(configSnapAgentCat.Category, ""), configSnapAgentCat)
         Else
             'add Layers
             snapAgentCategoryConfig = CType(mdictSnapAgents.Item(CheckItemCat(configSnapAgentCat.Category, "")), SnapAgentCategoryConfig)
@@ -189,7 +189,7 @@ Public Class StepConfiguration
     Public Sub AddEditTaskCategory(ByVal configEditTaskCat As EditTaskCategoryConfig) Implements IStepConfiguration.AddEditTaskCategory
         Dim categoryConfig As EditTaskCategoryConfig
         If mdictEditTasks.Contains(CheckItemCat(configEditTaskCat.Category, "")) = False Then
-            mdictEditTasks.Add(configEditTaskCat.Category, configEditTaskCat)
+            mdictEditTasks.Add(CheckItemCat(configEditTaskCat.Category, ""), configEditTaskCat)
         Else
             'add editTasks
             categoryConfig = CType(mdictEditTasks.Item(CheckItemCat(configEditTaskCat.Category, "")), EditTaskCategoryConfig)

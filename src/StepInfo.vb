@@ -493,7 +493,7 @@ Partial Public Class StepInfo
       If mTargetLayer IsNot Nothing Then
         ' Keeps the target layer's data frame in line with the step's, because the target layer
         ' writes that value out.
-        mTargetLayer.DataFrameName = Value
+        mTargetLayer.DataFrameName = msDataFrame
       End If
     End Set
   End Property
@@ -927,10 +927,12 @@ Partial Public Class StepInfo
       If mbClassicSnapping Then
         mSnapAgents.Clear() : mSnapAgents = Nothing
         mSnapAgents = New SnapAgentInfoCollection(arrSnappingInfo)
+        AddHandler mSnapAgents.BeforeSnapAgentInfoChanged, AddressOf Me.HandleSnappingChanged
         mSnapCmds.SetAllSnapping(enumChangeState.Unchanged)
       Else
         mSnapCmds.Clear() : mSnapCmds = Nothing
         mSnapCmds = New SnapCommandItemCollection(arrSnappingInfo)
+        AddHandler mSnapCmds.BeforeSnapAgentInfoChanged, AddressOf Me.HandleSnappingChanged
         mSnapAgents.SetAllSnapping(enumChangeState.Unchanged)
         ' In non-classic mode, per-layer snapping is reset as well. Every entry in marrLayerInfo
         ' must be a LayerInfo.
@@ -943,7 +945,7 @@ Partial Public Class StepInfo
 
   '''<exclude/>
   Friend Sub HandleSnappingChanged(ByVal sender As Object, ByVal e As SnapAgentInfoEventArgs)
-    OnPropertyChanged(New StepPropertyEventArgs(Me, e.SnapAgentChanged, e.SnapAgentInfo))
+    OnPropertyChanged(New StepPropertyEventArgs(Me, e.SnapAgentChanged, e.SnapAgentValue))
   End Sub
 
 #End Region
@@ -1436,8 +1438,8 @@ Partial Public Class StepInfo
         Dim cats As IList = StepConfiguration.Instance.GetAllEditTaskCategories()
         Dim item As EditTaskCategoryConfig
         Dim str As String
+        bFound = False
         For Each item In cats
-          bFound = False
           For Each str In item.EditTasks()
             If (str.ToLower.CompareTo(EditTask.ToLower)) = 0 Then
               bFound = True

@@ -154,9 +154,10 @@ Partial Public Class DescriptionItem
 #End Region
 
   ''' <summary>
-  ''' Hidden control used only to translate between RTF and plain text. It is never shown.
+  ''' Hidden control used only to translate between RTF and plain text. It is never shown. Not
+  ''' serialized: a deserialized item makes a new one when it next needs it.
   ''' </summary>
-  Private rtfEdit As New System.Windows.Forms.RichTextBox
+  <NonSerialized()> Private rtfEdit As New System.Windows.Forms.RichTextBox
 
   Public Sub New()
     Init()
@@ -209,6 +210,7 @@ Partial Public Class DescriptionItem
       Try
         ' Copies the plain text only, so formatting is dropped and the RTF is regenerated from
         ' the text. Failures are ignored.
+        If rtfEdit Is Nothing Then rtfEdit = New System.Windows.Forms.RichTextBox
         rtfEdit.Text = pDescriptionSource.DescriptionText
         msDescription = pDescriptionSource.DescriptionText
         msDescriptionRTF = rtfEdit.Rtf
@@ -334,6 +336,7 @@ Partial Public Class DescriptionItem
     End If
 
     Dim bSuccess As Boolean = False
+    If rtfEdit Is Nothing Then rtfEdit = New System.Windows.Forms.RichTextBox
     Try
       ' Setting Rtf throws for input that is not valid RTF. The fields are assigned only after
       ' it succeeds, so the fallback still sees the old state.
@@ -425,7 +428,7 @@ Friend Class DescriptionItemConverter
       Return True
     End If
 
-    Return MyBase.CanConvertFrom(context, destinationType)
+    Return MyBase.CanConvertTo(context, destinationType)
   End Function
 End Class
 

@@ -486,6 +486,6 @@ Friend Class TargetLayerItemConverter
 
     Public Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As Type) As Boolean
         If destinationType Is GetType(TargetLayerItem) Then Return True
-        Return MyBase.CanConvertFrom(context, destinationType)
+        Return MyBase.CanConvertTo(context, destinationType)
     End Function
 End Class

@@ -27,7 +27,6 @@ Partial Public Class StepTemplateInfo
         msDataFrameName = sDataFrameName
         Me.LayerName = sLayerName
         msTemplateName = sTemplateName
-        mbIsComposite = False
         mConstructionTool = New ConstructionToolItem()
 	End Sub
 

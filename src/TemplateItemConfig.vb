@@ -59,7 +59,7 @@ Partial Public Class TemplateItemConfig
         If pTool IsNot Nothing AndAlso pTool.InnerText.Trim.Length > 0 Then mgDefaultTool = New System.Guid(pTool.InnerText.Trim)
     End Sub
 
-    Public Sub WriteToConfigXMLString(ByVal sBuf As System.Text.StringBuilder, ByVal sIndent As String) Implements IStepInfoConfig.WriteToConfigXMLString
+    Public Overridable Sub WriteToConfigXMLString(ByVal sBuf As System.Text.StringBuilder, ByVal sIndent As String) Implements IStepInfoConfig.WriteToConfigXMLString
         Dim bldr As StringBuilder = New System.Text.StringBuilder
         Dim xmlDoc As XmlDocument = New System.Xml.XmlDocument()
 

@@ -2,6 +2,7 @@
 ''' One validation message with its kind. Every kind other than the three warning kinds counts as an
 ''' error.
 ''' </summary>
+<Serializable()> _
 Public Class ValidationItem
     Private msMsg As String
     Private mType As enumValidationItemType
@@ -119,6 +120,7 @@ End Class
 ''' Typed list of ValidationItem. Each item is exactly one of error or warning, so ErrorCount plus
 ''' WarningCount equals Count.
 ''' </summary>
+<Serializable()> _
 Public Class ValidationItemCollection
     Inherits CollectionBase
 

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Text
 Imports Esri.Apf.Apps.TaskAssistantSDK
 
@@ -40,6 +41,24 @@ Public Class StepInfoTests
         pProp = System.ComponentModel.TypeDescriptor.GetProperties(pStep)("EditTask")
         Assert.False(pProp.IsReadOnly)
         Assert.IsType(Of EditTaskEditor)(pProp.GetEditor(GetType(System.Drawing.Design.UITypeEditor)))
+    End Sub
+
+    <Fact>
+    Public Sub ShowsLocalizedTextsEnumTextsAndTheDataFrameListInTheGrid()
+        StepConfiguration.Instance.AddDataframe(New DataFrameConfig("Parcels"))
+        Try
+            Dim pProp As System.ComponentModel.PropertyDescriptor = System.ComponentModel.TypeDescriptor.GetProperties(New StepInfo("Digitize poles"))("DataFrame")
+            Assert.Equal("Data Frame", pProp.DisplayName)
+            Assert.Equal("The data frame that holds the layers used by the step.", pProp.Description)
+            Assert.Equal("Map", pProp.Category)
+            Assert.Equal(New Object() {"Parcels", " "}, pProp.Converter.GetStandardValues().Cast(Of Object).ToArray)
+            Dim pEnum As System.ComponentModel.TypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(GetType(StepInfo.enumChangeState))
+            Assert.IsType(Of LocalizedEnumConverter)(pEnum)
+            Assert.Equal("Unchanged", pEnum.ConvertToString(StepInfo.enumChangeState.Unchanged))
+            Assert.Equal(StepInfo.enumChangeState.On, pEnum.ConvertFromString("On"))
+        Finally
+            StepConfiguration.Instance.ClearAllDataFrames()
+        End Try
     End Sub
 
 End Class
