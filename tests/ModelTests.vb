@@ -18,9 +18,7 @@ Public Class ModelTests
     End Function
 
     Private Shared Function Map(ByVal sXml As String) As DataFrameConfig
-        Dim pMap As New DataFrameConfig("")
-        pMap.PopulateFromConfigXmlNode(Node(sXml))
-        Return pMap
+        Return New DataFrameConfig(Node(sXml))
     End Function
 
     ''' <summary>A map with the Poles layer, a Buffer GP tool and one snap command.</summary>
