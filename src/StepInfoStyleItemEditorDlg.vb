@@ -222,12 +222,10 @@ Public Class StepInfoStyleItemEditorDlg
         '********************************************************************
         StyleManager.StepInfoStyleFolder = Esri.Apf.Common.IO.FileName.GetPathFromFile(sFilename, True)
         For Each pStyle In pImportStyles.SelectedStyles
-            ' Every selected style is written, including ones whose name already exists. Only
-            ' adding a duplicate to the manager is skipped.
-            ReadWriteStepInfoStyle.WriteStyleToFile(pStyle)
             If (mpLocalManager.StyleExists(pStyle.Name)) Then
                 bDupeError = True
             Else
+                ReadWriteStepInfoStyle.WriteStyleToFile(pStyle)
                 mpLocalManager.Add(pStyle)
             End If
         Next

@@ -21,7 +21,7 @@
 
     Public Sub Remove(ByVal sStyleName As String)
         If (Contains(sStyleName)) Then
-            List.Remove(sStyleName)
+            List.Remove(FindStyle(sStyleName))
         End If
     End Sub
 

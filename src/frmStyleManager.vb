@@ -554,6 +554,8 @@ Public Class frmStyleManager
         Next
 
         'Count Open Nodes to get start depth
+        ' A grid without the gridView field (Mono's) keeps its own splitter.
+        If PropertyGrid1.GetType.GetField("gridView", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) Is Nothing Then Exit Sub
         oPropertyGridView = PropertyGrid1.GetType.InvokeMember("gridView", Reflection.BindingFlags.NonPublic _
                                         Or Reflection.BindingFlags.Instance _
                                         Or Reflection.BindingFlags.GetField, _
