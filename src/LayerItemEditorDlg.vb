@@ -60,7 +60,7 @@ Partial Public Class LayerItemEditorDlg
         ' The label keeps this offset from the splitter. Resize events before Load are ignored
         ' because the offset is not yet known.
         mDiffX = Label5.Left - Splitter1.Left
-        If cmbDataFrame.Items.Count > 0 Then
+        If cmbDataFrame.Items.Count > 0 AndAlso cmbDataFrame.SelectedIndex < 0 Then
             cmbDataFrame.SelectedItem = cmbDataFrame.Items(0)
         End If
         chkSetAll.Checked = False
@@ -356,7 +356,7 @@ Partial Public Class LayerItemEditorDlg
             If mdictSelLayerInfo.Contains(liItem.Text.ToLower) Then
                 oLayerInfo = mdictSelLayerInfo(liItem.Text.ToLower)
             Else
-                oLayerInfo = New LayerInfo(liItem.Text.ToLower)
+                oLayerInfo = New LayerInfo(liItem.Text)
             End If
 
             mpSelStepLayerInfo.AddItem(oLayerInfo)
@@ -477,6 +477,7 @@ Partial Public Class LayerItemEditorDlg
             Dim liItem As New ListViewItem(item.LayerName)
             lvwLayers.Items.Add(liItem)
         Next
+        miPrevDataFrameSelIndex = cmbDataFrame.SelectedIndex
         lvwLayers.Invalidate()
     End Sub
 

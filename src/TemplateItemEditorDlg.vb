@@ -23,6 +23,11 @@ Public Class TemplateItemEditorDlg
     ''' the splitter. For example, a label at 210 and a splitter at 200 give 10.
     ''' </summary>
     Private mDiffX As Integer = 0
+    ''' <summary>
+    ''' What OK chose, kept because Mono's tree forgets its selected node once the closed dialog's
+    ''' handle is gone, before the editor reads the result.
+    ''' </summary>
+    Private mSelectedTemplate As StepTemplateInfo = Nothing
 
 #End Region
 
@@ -136,6 +141,7 @@ Public Class TemplateItemEditorDlg
             SetTemplate(New StepTemplateInfo)
             ctrlTemplates.Invalidate()
         ElseIf pButton Is btnOk Then
+            mSelectedTemplate = GetSelectedTemplate()
             DialogResult = System.Windows.Forms.DialogResult.OK
             Close()
         ElseIf pButton Is btnCancel Then
@@ -224,6 +230,7 @@ Public Class TemplateItemEditorDlg
     ''' set; otherwise the control's result is returned as is.
     ''' </summary>
     Public Function GetSelectedTemplate() As StepTemplateInfo
+        If mSelectedTemplate IsNot Nothing Then Return mSelectedTemplate
         Dim stTemplateInfo As StepTemplateInfo = ctrlTemplates.GetSelectedTemplate()
 
         If stTemplateInfo.LayerName.Length > 0 And stTemplateInfo.TemplateName.Length > 0 Then
