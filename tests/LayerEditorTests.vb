@@ -14,9 +14,7 @@ Public Class LayerEditorTests
             "<map><mapname>Layers</mapname><layer><layername>Poles</layername><shapetype>Point</shapetype><layersubtype>Wood</layersubtype>" &
             "<Template><templatename>Wood pole</templatename><tool>" & TOOL_GUID & "</tool></Template></layer><layer><layername>Lines</layername></layer></map>",
             "<map><mapname>Field</mapname><layer><layername>Valves</layername></layer><layer><layername>Hydrants</layername></layer></map>"}
-            Dim pFrame As New DataFrameConfig("")
-            pFrame.PopulateFromConfigXmlNode(StepInfoTests.Node(sMap))
-            pConfig.AddDataframe(pFrame)
+            pConfig.AddDataframe(New DataFrameConfig(StepInfoTests.Node(sMap)))
         Next
         pConfig.AddConstructionTool("Point", New ConstructionToolItemConfig(StepInfoTests.Node(
             "<constructiontask><guid>" & TOOL_GUID & "</guid><caption>Point</caption></constructiontask>")))
