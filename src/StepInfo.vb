@@ -623,12 +623,11 @@ Partial Public Class StepInfo
       Return New StepLayerInfo(msDataFrame, marrLayerInfo)
     End Get
     Set(ByVal Value As StepLayerInfo)
-      ' Unlike the other configuration setters, this one has no editor flag check. It writes
-      ' msDataFrame directly, so the target layer's data frame is not updated and no Dataframe
-      ' change is raised.
+      ' Unlike the other configuration setters, this one has no editor flag check. The data frame
+      ' is set through DataFrame, which keeps the target layer's data frame in line.
       If Value IsNot Nothing Then
         OnPropertyChanged(New StepPropertyEventArgs(Me, "Layers", Value))
-        msDataFrame = Value.DataFrameName
+        DataFrame = Value.DataFrameName
         UpdateLayerInfo(Value.GetItemInfo)
       End If
     End Set
@@ -1419,7 +1418,7 @@ Partial Public Class StepInfo
       Next
       If Not bFound Then
         If gp.msToolbox.Length > 0 Then
-          err = New ValidationItem(String.Format(My.Resources.sGPItemDoesNotExist2, gp.msDisplayName, gp.msToolbox), enumValidationItemType.errGPItem)
+          err = New ValidationItem(String.Format(My.Resources.sGPItemDoesNotExist2, gp.ToString, gp.msToolbox), enumValidationItemType.errGPItem)
           mValidationItems.Add(err)
         Else
           err = New ValidationItem(String.Format(My.Resources.sGPItemDoesNotExist, gp.msName), enumValidationItemType.errGPItem)

@@ -87,8 +87,9 @@ Public Class TargetLayerEditorCtl
                 pNodeToSelect = pNodeParent
             End If
         End If
-        ' EnsureVisible expands the parent so a selected subtype shows.
+        ' EnsureVisible expands the parent so a selected subtype shows; that expand is no click.
         If (pNodeToSelect IsNot Nothing) Then pNodeToSelect.EnsureVisible()
+        mbClickOnPlus = False
         tvwTargetLayer.SelectedNode = pNodeToSelect
         tvwTargetLayer.ResumeLayout()
         tvwTargetLayer.Refresh()

@@ -11,7 +11,7 @@ Public Class LayerEditorTests
     Public Sub New()
         Dim pConfig As StepConfiguration = StepConfiguration.Instance
         For Each sMap As String In New String() {
-            "<map><mapname>Layers</mapname><layer><layername>Poles</layername><shapetype>Point</shapetype><layersubtype>Wood</layersubtype>" &
+            "<map><mapname>Layers</mapname><layer><layername>Poles</layername><shapetype>Point</shapetype><layersubtype>Wood</layersubtype><layersubtype>Steel</layersubtype>" &
             "<Template><templatename>Wood pole</templatename><tool>" & TOOL_GUID & "</tool></Template></layer><layer><layername>Lines</layername></layer></map>",
             "<map><mapname>Field</mapname><layer><layername>Valves</layername></layer><layer><layername>Hydrants</layername></layer></map>"}
             pConfig.AddDataframe(New DataFrameConfig(StepInfoTests.Node(sMap)))
@@ -55,6 +55,7 @@ Public Class LayerEditorTests
                                                         End Sub)
 
         Assert.Equal("Field", pStep.DataFrame)
+        Assert.Equal("Field", pStep.TargetLayer.DataFrameName)
         Assert.Equal("Valves;Hydrants;", LayerNames(pStep))
     End Sub
 
@@ -117,19 +118,22 @@ Public Class LayerEditorTests
         Assert.Equal(TOOL_GUID, pStep.TemplateItem.ConstructionTool.Tool)
     End Sub
 
+    ' The first click was ignored: the expand that shows the current subtype was taken for a click.
     <Fact>
     Public Sub TargetLayerEditorPicksALayerSubtype()
-        Dim pStep As New StepInfo("Replace a pole")
-        pStep.DataFrame = "Layers"
+        Dim pStep As New StepInfo(StepInfoTests.Node("<task_step><name>Replace a pole</name><dataframe>Layers</dataframe>" &
+            "<targetlayer><name>Poles</name><subtype>Wood</subtype></targetlayer></task_step>"))
 
         pStep.TargetLayer = EditorHost.Edit(pStep, "TargetLayer", Sub(ctl)
                                                                       Dim tvw As TreeView = CType(ctl, TargetLayerEditorCtl).tvwTargetLayer
-                                                                      tvw.SelectedNode = tvw.Nodes(0).Nodes(0)
-                                                                      EditorHost.Raise(tvw, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                                                                      Dim rc As Rectangle = tvw.Nodes(0).Nodes(1).Bounds
+                                                                      Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0)
+                                                                      EditorHost.Raise(tvw, "OnMouseDown", e)
+                                                                      EditorHost.Raise(tvw, "OnMouseUp", e)
                                                                   End Sub)
 
         Assert.Equal("Poles", pStep.TargetLayer.TargetLayer)
-        Assert.Equal("Wood", pStep.TargetLayer.TargetLayerSubtype)
+        Assert.Equal("Steel", pStep.TargetLayer.TargetLayerSubtype)
         Assert.Equal("Layers", pStep.TargetLayer.DataFrameName)
     End Sub
 

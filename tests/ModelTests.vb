@@ -130,16 +130,19 @@ Public Class ModelTests
     <Fact>
     Public Sub ValidatesAStepAgainstTheConfiguration()
         Configure()
-        ' The GP tool is found; the edit task must still be reported with no edit task configured.
+        ' Buffer is found and Dissolve, unconfigured, is named; the edit task must still be reported
+        ' with no edit task configured.
         Dim pStep As New StepInfo(Node("<task_step><name>Move</name><dataframe>Layers</dataframe><edit_task>Reshape</edit_task>" &
-            "<layer><name>Nowhere</name><visible>1</visible></layer><arcmapcmditem>No.Such;Tools</arcmapcmditem><arcmapgpitem>Analysis Tools;Buffer</arcmapgpitem></task_step>"))
+            "<layer><name>Nowhere</name><visible>1</visible></layer><arcmapcmditem>No.Such;Tools</arcmapcmditem><arcmapgpitem>Analysis Tools;Buffer</arcmapgpitem>" &
+            "<arcmapgpitem>Analysis Tools;Dissolve_management</arcmapgpitem></task_step>"))
         pStep.TreeNode = New TreeNode
         Assert.True(pStep.HasArcGISProperties)
 
         pStep.Validate(False, False)
         Dim eTypes = pStep.ValidationItems.Cast(Of ValidationItem).Select(Function(v) v.ValidationType).ToArray
         Assert.Equal(New enumValidationItemType() {enumValidationItemType.warningNoDescription, enumValidationItemType.errLayers,
-                     enumValidationItemType.errCommand, enumValidationItemType.errEditTask}, eTypes)
+                     enumValidationItemType.errCommand, enumValidationItemType.errGPItem, enumValidationItemType.errEditTask}, eTypes)
+        Assert.Equal("Geoprocessing tool 'Dissolve_management' does not exist in toolbox 'Analysis Tools'", pStep.ValidationItems(3).ValidationMsg)
 
         Assert.True(pStep.ContainsUnsupportedElements(True, False))
         pStep.ClearUnsupportedElements(True)
