@@ -1,3 +1,4 @@
+Imports System.ComponentModel
 Imports System.Text
 
 ''' <summary>
@@ -9,6 +10,8 @@ Public Class MainForm
 
     Private ReadOnly msWorkflowFile As String
     Private msRootName As String
+    Private mbTaskEditing As Boolean
+    Private mbClassicSnapping As Boolean
     Private WithEvents tvwSteps As New TreeView With {.Dock = DockStyle.Left, .Width = 250, .HideSelection = False}
     Private WithEvents pgdStep As New PropertyGrid With {.Dock = DockStyle.Fill}
     Private WithEvents btnValidate As New Button With {.Text = "Validate", .AutoSize = True}
@@ -33,6 +36,14 @@ Public Class MainForm
         Dim pDoc As New XmlDocument
         pDoc.Load(sWorkflowFile)
         msRootName = pDoc.DocumentElement.Name
+        ' A step with an edit task or target layer opens the workflow in task editing mode, and
+        ' a step with snapping in classic snapping; the grid shows that mode's properties only.
+        mbTaskEditing = pDoc.SelectSingleNode("//task_step[edit_task or targetlayer]") IsNot Nothing
+        mbClassicSnapping = pDoc.SelectSingleNode("//task_step[snapping]") IsNot Nothing
+        Dim pMode As Attribute = If(mbTaskEditing, CType(New TaskEditingAttribute, Attribute), New TemplateEditingAttribute)
+        ' Built from the grid's own (Browsable) default: Mono's setter drops a value given before its
+        ' getter has made that default.
+        pgdStep.BrowsableAttributes = AttributeCollection.FromExisting(pgdStep.BrowsableAttributes, pMode)
         AddSteps(pDoc.DocumentElement, tvwSteps.Nodes)
         tvwSteps.ExpandAll()
     End Sub
@@ -54,9 +65,11 @@ Public Class MainForm
         Next
     End Sub
 
-    Private Shared Sub AddSteps(ByVal pParent As XmlNode, ByVal pNodes As TreeNodeCollection)
+    Private Sub AddSteps(ByVal pParent As XmlNode, ByVal pNodes As TreeNodeCollection)
         For Each pStepNode As XmlNode In pParent.SelectNodes("task_step")
             Dim pStep As New StepInfo(pStepNode)
+            pStep.UsingEditTemplates = Not mbTaskEditing
+            pStep.UsingClassicSnapping = mbClassicSnapping
             Dim pTreeNode As TreeNode = pNodes.Add(pStep.Name)
             pTreeNode.Tag = pStep
             pStep.TreeNode = pTreeNode
