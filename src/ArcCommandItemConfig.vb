@@ -123,8 +123,12 @@ Public Class ArcCommandItemConfig
 
         Me.New(sProgid, sCategory, sCaption, sGuid, sName, sMessage, sParams, bmpImage)
         mParamDlgStyle = style
-        msParamDlgValues = sParamValues
-        msParamDlgText = sParamDlgText
+        If sParamValues IsNot Nothing Then
+            msParamDlgValues = sParamValues
+        End If
+        If sParamDlgText IsNot Nothing Then
+            msParamDlgText = sParamDlgText
+        End If
     End Sub
 
     Public Sub New(ByVal cmdItem As ArcCommandItemConfig)
@@ -249,7 +253,7 @@ Public Class ArcCommandItemConfig
             Dim sProgidWithCategory As String = msProgId & ";" & msCategory
 
             If (msParams.Length > 0) Then
-                sBuf.Append(sIndent & "<arcmapcmditem params=""" & msParams & """><![CDATA[" & sProgidWithCategory & "]]></arcmapcmditem>" + vbNewLine)
+                sBuf.Append(sIndent & "<arcmapcmditem params=""" & System.Security.SecurityElement.Escape(msParams) & """><![CDATA[" & sProgidWithCategory & "]]></arcmapcmditem>" + vbNewLine)
             Else
                 sBuf.Append(sIndent & "<arcmapcmditem><![CDATA[" & sProgidWithCategory & "]]></arcmapcmditem>" + vbNewLine)
             End If
@@ -416,7 +420,7 @@ Public Class ArcCommandItemConfig
 #End Region
 
     Protected Function StripBrackets(ByVal sItem As String) As String
-        Return sItem.Replace("<", "").Replace(">", "")
+        Return sItem.Replace("<", "").Replace(">", "").Replace("&", "&amp;")
     End Function
 
 End Class
@@ -438,18 +442,17 @@ Public Class ArcCommandItemConfigComparer
                 If x.msProgId.ToLower.CompareTo(y.msProgId.ToLower) = 0 Then
                     Return x.msName.ToLower.CompareTo(y.msName.ToLower)
                 Else
-                    ' Both progids are expected to contain a ".". With none, Substring(0, -1)
-                    ' throws outside the Try.
+                    ' A progid without a "." has an empty prefix and is compared as a whole.
                     Dim iXPos As Integer = x.msProgId.LastIndexOf(".".ToCharArray())
                     Dim sXOnly, sYOnly As String
-                    Dim sXVersion As String = x.msProgId.Substring(0, iXPos)
+                    Dim sXVersion As String = x.msProgId.Substring(0, Math.Max(iXPos, 0))
                     Dim sYVersion As String
                     Dim iYPos As Integer
 
                     sXOnly = x.msProgId.Substring(iXPos + 1)
                     iYPos = y.msProgId.LastIndexOf(".".ToCharArray())
 
-                    sYVersion = y.msProgId.Substring(0, iYPos)
+                    sYVersion = y.msProgId.Substring(0, Math.Max(iYPos, 0))
                     sYOnly = y.msProgId.Substring(iYPos + 1)
 
                     ' For example, "A.Cmd.2" sorts before "A.Cmd.10" because 2 < 10, whereas a

@@ -19,7 +19,7 @@ Public Class CmdItemEditor
         ' context.Instance must be a StepInfo and value a non-Nothing StepCmdInfo, or the casts
         ' and GetItemInfo fail.
         Dim sValue As StepCmdInfo = CType(value, StepCmdInfo)
-        Dim sRet As StepCmdInfo = Nothing
+        Dim sRet As StepCmdInfo = sValue
         Dim infoDlg As CmdItemEditorDlg
         Dim pThisStep As StepInfo = CType(context.Instance, StepInfo)
 
@@ -37,7 +37,7 @@ Public Class CmdItemEditor
                 IWindowsFormsEditorService)
 
         ' The dialog is filled even when there is no editor service. In that case, or on Cancel,
-        ' sRet stays Nothing.
+        ' sRet stays the original value.
         If Not svc Is Nothing Then
             ' Shared by every editor instance. It is only ever set to True in this class, never
             ' reset.

@@ -237,6 +237,7 @@ Public Class CmdItemEditorDlg
                 If (dlg.ShowDialog = DialogResult.OK) Then
                     cmdItemInfo.msParams = dlg.Parameters
                 End If
+                dlg.Dispose()
                 dlg = Nothing
 
             End If
@@ -341,9 +342,9 @@ Public Class CmdItemEditorDlg
         Dim sKey As String = cmdItemInfo.msCategory
         oConfigCmdItem = Nothing
         Try
-            ' An empty or "not available" category falls through to a scan of every category,
-            ' and the first ProgID match in dictionary order wins.
-            If (sKey.Length > 0 And (Not sKey = My.Resources.sNotAvailable)) Then
+            ' An empty, "not available" or unknown category falls through to a scan of every
+            ' category, and the first ProgID match in dictionary order wins.
+            If (sKey.Length > 0 And (Not sKey = My.Resources.sNotAvailable)) AndAlso mdictCommandItems.Contains(sKey) Then
                 'Get config item directly
                 Dim configCmdItemCat As ArcCommandItemCategoryConfig = CType(mdictCommandItems(sKey), ArcCommandItemCategoryConfig)
                 oConfigCmdItem = configCmdItemCat.ArcCommandItemFromProgid(cmdItemInfo.msProgId)

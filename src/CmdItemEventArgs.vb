@@ -20,9 +20,8 @@ Public Class CmdItemEventArgs
     ''' <summary>Gets the command item data collection (by value).</summary>
     Public ReadOnly Property CommandItems() As IList
         Get
-            ' Returns the same copy on every call, so one handler's edits are seen by later
-            ' handlers.
-            Return marrCmdItems
+            ' A new copy on every call, so one handler's edits are not seen by later handlers.
+            Return New ArrayList(marrCmdItems)
         End Get
     End Property
 

@@ -12,8 +12,7 @@ Public Class DataFrameConfig
     Private msName As String
     ''' <summary>
     ''' This Hashtable compares keys case-sensitively, so Contains and GetLayer need the exact
-    ''' layer name. GetLayer's own lowercase comparison then returns the first list entry that
-    ''' matches ignoring case.
+    ''' layer name.
     ''' </summary>
     Private mHashTable As Hashtable
     ''' <summary>
@@ -82,7 +81,7 @@ Public Class DataFrameConfig
     Public Function GetLayer(ByVal sLayerName As String) As LayerItemConfig
         If Contains(sLayerName) Then
             For Each pLayer As LayerItemConfig In List
-                If pLayer.LayerName.ToLower.CompareTo(sLayerName.ToLower) = 0 Then
+                If pLayer.LayerName.CompareTo(sLayerName) = 0 Then
                     Return pLayer
                 End If
             Next

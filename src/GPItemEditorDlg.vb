@@ -125,7 +125,8 @@ Public Class GPItemEditorDlg
         ' GetGPItemsSelected returns this snapshot instead of reading the list view.
         marrSelectedGPItems = New ArrayList
 
-        ' This reads mbCancelled, so the Ok and Cancel branches must set it before calling Close.
+        ' Closing other than by Ok (Cancel, or the window's close button) counts as cancelled.
+        mbCancelled = (Me.DialogResult <> DialogResult.OK)
         If mbCancelled = False Then
 
             Dim lvwItem As ListViewItem
@@ -311,6 +312,8 @@ Public Class GPItemEditorDlg
     Private Sub lstToolboxes_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstToolboxes.SelectedIndexChanged
         Dim gpTbx As GPItemToolboxConfig = CType(lstToolboxes.SelectedItem, GPItemToolboxConfig)
         tvwTools.Nodes.Clear()
+        ' Clearing raises no AfterSelect, so the Description button is disabled here.
+        btnDescription.Enabled = False
         If gpTbx Is Nothing Then
             Return
         End If
@@ -476,6 +479,7 @@ Public Class GPItemEditorDlg
     Private Sub RefreshLists(ByVal sText As String, ByVal sSelTbx As String)
         lstToolboxes.Items.Clear()
         tvwTools.Nodes.Clear()
+        btnDescription.Enabled = False
         Dim de As DictionaryEntry
         Dim iSelTaskIndex As Integer = -1
         Dim gpTbx As GPItemToolboxConfig = Nothing

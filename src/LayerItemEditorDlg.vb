@@ -151,14 +151,17 @@ Partial Public Class LayerItemEditorDlg
 
             search = oLayerInfo.Name
             itemIn = Nothing
-            For Each orig In mpOrigSelLayerInfo.GetItemInfo()
-                ' Layer names are matched without regard to case, as are all keys of
-                ' mdictSelLayerInfo.
-                If orig.Name.ToLower.CompareTo(search.ToLower) = 0 Then
-                    itemIn = orig
-                    Exit For
-                End If
-            Next
+            ' Without an original selection (none was given) every layer is absent from it.
+            If mpOrigSelLayerInfo IsNot Nothing Then
+                For Each orig In mpOrigSelLayerInfo.GetItemInfo()
+                    ' Layer names are matched without regard to case, as are all keys of
+                    ' mdictSelLayerInfo.
+                    If orig.Name.ToLower.CompareTo(search.ToLower) = 0 Then
+                        itemIn = orig
+                        Exit For
+                    End If
+                Next
+            End If
 
             If itemIn Is Nothing = False Then
                 oLayerInfo.CopyStepInfo(itemIn)

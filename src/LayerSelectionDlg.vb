@@ -157,7 +157,7 @@ Partial Friend Class LayerSelectionDlg
             'Remove it from the left
             lstSource.Items.RemoveAt(lstSource.SelectedIndex)
             'Add it to the right
-            lstTarget.SelectedItem = lstTarget.Items.Add(str)
+            lstTarget.SelectedIndex = lstTarget.Items.Add(str)
         End If
     End Sub
 

@@ -83,7 +83,7 @@ Public Class LocalizedEnumConverter
             Dim ret As Object
             Try
                 ret = EnumValToString(key)
-                Return ret
+                If ret IsNot Nothing Then Return ret
             Catch ex As Exception
 
             End Try

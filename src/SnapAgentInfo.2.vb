@@ -568,18 +568,18 @@ Public Class SnappingItemEditor
     Public Overloads Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
 
         If value Is Nothing Then
-            value = String.Empty
+            value = New StepSnappingInfo(New SnapAgentInfoCollection)
         End If
 
         ' value must be a StepSnappingInfo.
         Dim itemList As StepSnappingInfo = CType(value, StepSnappingInfo)
-        Dim retVal As StepSnappingInfo = Nothing
+        Dim retVal As StepSnappingInfo = itemList
 
         Dim theDlg As New SnapAgentCollectionEditorDlg
         ' GetItemInfo hands over the held collection itself, not a copy.
         theDlg.Snapping = itemList.GetItemInfo
 
-        ' Without an editor service no dialog is shown and Nothing is returned.
+        ' Without an editor service no dialog is shown and the original value is returned.
         Dim editorService As System.Windows.Forms.Design.IWindowsFormsEditorService = CType(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), System.Windows.Forms.Design.IWindowsFormsEditorService)
 
         ' Display the UI
@@ -598,7 +598,7 @@ Public Class SnappingItemEditor
         theDlg = Nothing
 
 
-        ' Nothing when the dialog was cancelled or there was no editor service.
+        ' The original value when the dialog was cancelled or there was no editor service.
         Return retVal
 
     End Function

@@ -127,7 +127,8 @@ Public Class SnapCommandItemConfig
             sBuf.Append(sIndent + "<snapcmditem><![CDATA[" + msGuid + "]]></snapcmditem>" & vbCrLf)
         Else
             ' Only the guid is wrapped in CDATA. Caption and category go in as plain element
-            ' text with < and > removed rather than escaped, so "<Edit>" is written as "Edit".
+            ' text with < and > removed rather than escaped, so "<Edit>" is written as "Edit"; "&"
+            ' is escaped.
             sBuf.Append(sIndent + "<snapcmditem>" & vbCrLf)
             sBuf.Append(sIndent + StepInfoGlobal.sTab + "<guid><![CDATA[" + msGuid + "]]></guid>" & vbCrLf)
             sBuf.Append(sIndent + StepInfoGlobal.sTab + "<progid>" + msProgId + "</progid>" & vbCrLf)
@@ -208,7 +209,7 @@ Public Class SnapCommandItemConfig
     ''' <param name="sItem"></param>
     ''' <returns></returns>
     Protected Function StripBrackets(ByVal sItem As String) As String
-        Return sItem.Replace("<", "").Replace(">", "")
+        Return sItem.Replace("<", "").Replace(">", "").Replace("&", "&amp;")
     End Function
 
 

@@ -736,7 +736,7 @@ Public Class StepConfiguration
     ''' <returns>List of arc commands</returns>
     ''' <Remarks> If no command item category is provided. All the commands from all categories are sent back </Remarks>
     Public Function GetCommandItems(ByVal sCommandItemCategory As String) As System.Collections.IList Implements IStepConfiguration.GetCommandItems
-        If mdictCommandItems.Contains(sCommandItemCategory) Then
+        If sCommandItemCategory IsNot Nothing AndAlso mdictCommandItems.Contains(sCommandItemCategory) Then
             Return CType(mdictCommandItems.Item(sCommandItemCategory), ArcCommandItemCategoryConfig).ArcCommandItems
         End If
         'if no category is provided or none found with the given name, return all
@@ -796,7 +796,7 @@ Public Class StepConfiguration
     ''' <returns>List of gp tool object</returns>
     ''' <Remarks> If no toolbox name is provided, all gp tool objects from all toolboxes are sent back </Remarks>
     Public Function GetGPItems(ByVal sToolbox As String) As System.Collections.IList Implements IStepConfiguration.GetGPItems
-        If mdictGPItems.Contains(sToolbox) Then
+        If sToolbox IsNot Nothing AndAlso mdictGPItems.Contains(sToolbox) Then
             Return CType(mdictGPItems.Item(sToolbox), GPItemToolboxConfig).GPItems
         End If
 

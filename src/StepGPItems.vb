@@ -342,7 +342,7 @@ Imports Esri.Apf.Apps.TaskAssistantSDK.Common
   ''' <param name="sItem">String</param>
   ''' <returns>String</returns>
   Private Function StripBrackets(ByVal sItem As String) As String
-    Return sItem.Replace("<", "").Replace(">", "")
+    Return sItem.Replace("<", "").Replace(">", "").Replace("&", "&amp;")
   End Function
 
   Private Function StringToToolType(ByVal sToolType As String) As GPToolType
@@ -500,7 +500,7 @@ Public Class GPItemEditor
 
   Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
     Dim orgGPItem As StepGPInfo = CType(value, StepGPInfo)
-    Dim updatedGPItem As StepGPInfo = Nothing
+    Dim updatedGPItem As StepGPInfo = orgGPItem
     Dim GPItemEditorDlg As New GPItemEditorDlg
 
     Dim editorService As IWindowsFormsEditorService
@@ -514,8 +514,7 @@ Public Class GPItemEditor
       ' Set before the dialog is shown and never reset here.
       ControlInvoked = True
       If editorService.ShowDialog(GPItemEditorDlg) <> DialogResult.Cancel Then
-        ' On Cancel, or when no editor service is available, Nothing is returned rather than the
-        ' original value.
+        ' On Cancel, or when no editor service is available, the original value is returned.
         updatedGPItem = New StepGPInfo(GPItemEditorDlg.GetGPItemsSelected)
       End If
     End If

@@ -120,6 +120,7 @@ Partial Public Class StepInfo
   End Property
   Protected mStepEvaluation As enumStepEvaluation
 
+  <ReadOnlyAttribute(False)> _
   Public Property EvaluationMessage() As String
     Get
       Return msEvalMsg
@@ -840,7 +841,8 @@ Partial Public Class StepInfo
         Dim ra As ReadOnlyAttribute = dscr.Attributes(GetType(ReadOnlyAttribute))
         ' ReadOnlyAttribute has no setter, so its private isReadOnly field (Mono's
         ' <IsReadOnly>k__BackingField) is written through reflection. The descriptors come from TypeDescriptor.GetProperties on the type, so the
-        ' change reaches every StepInfo shown in a grid, not only this one.
+        ' change reaches every StepInfo shown in a grid, not only this one. Every browsable property
+        ' declares its own ReadOnlyAttribute, so the framework's shared default is never changed.
         Dim ranowfield As Reflection.FieldInfo = If(ra.GetType().GetField("isReadOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ra.GetType().GetField("<IsReadOnly>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
         ranowfield.SetValue(ra, Not mbCanEditStep)
 
@@ -1104,7 +1106,7 @@ Partial Public Class StepInfo
           ' The exception is swallowed, and the params stay as the constructor set them.
           If elem.Attributes.Count > 0 Then
             Try
-              cmditm.msParams = elem.Attributes("params").InnerXml.Trim
+              cmditm.msParams = elem.Attributes("params").Value.Trim
               If cmditm.msParams Is Nothing Then cmditm.msParams = String.Empty
             Catch ex As Exception
 

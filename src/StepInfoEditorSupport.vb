@@ -260,10 +260,10 @@ Partial Public Class DescriptionItem
       End If
 
       If (bWriteRTF = True) Then
-        sBuf.Append(sIndent & "<descriptionRTF><![CDATA[" & msDescriptionRTF & "]]></descriptionRTF>" & vbNewLine)
-        sBuf.Append(sIndent & "<description><![CDATA[" & msDescription & "]]></description>" & vbNewLine)
+        sBuf.Append(sIndent & "<descriptionRTF><![CDATA[" & msDescriptionRTF.Replace("]]>", "]]]]><![CDATA[>") & "]]></descriptionRTF>" & vbNewLine)
+        sBuf.Append(sIndent & "<description><![CDATA[" & msDescription.Replace("]]>", "]]]]><![CDATA[>") & "]]></description>" & vbNewLine)
       Else
-        sBuf.Append(sIndent & "<description><![CDATA[" & msDescription & "]]></description>" & vbNewLine)
+        sBuf.Append(sIndent & "<description><![CDATA[" & msDescription.Replace("]]>", "]]]]><![CDATA[>") & "]]></description>" & vbNewLine)
       End If
     Else
       ' An empty description is written as a self-closing element.
@@ -424,7 +424,7 @@ Friend Class DescriptionItemConverter
   Public Overrides Function CanConvertTo(ByVal context As ITypeDescriptorContext, _
   ByVal destinationType As Type) As Boolean
 
-    If (destinationType Is GetType(DescriptionItem)) Then
+    If (destinationType Is GetType(String)) Then
       Return True
     End If
 

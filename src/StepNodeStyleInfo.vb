@@ -390,7 +390,7 @@ End Class
         If msName.Length > 0 Then
             sBuf.Append(sIndent & "<targetlayer>" & vbCrLf)
             sBuf.Append(sIndent & sTab & "<name><![CDATA[" & msName & "]]></name>" & vbCrLf)
-            If msSubtype.Length > 0 Then sBuf.Append(sIndent & sTab & "<subtype>" & msSubtype & "</subtype>" & vbCrLf)
+            If msSubtype.Length > 0 Then sBuf.Append(sIndent & sTab & "<subtype><![CDATA[" & msSubtype & "]]></subtype>" & vbCrLf)
             sBuf.Append(sIndent & "</targetlayer>" & vbCrLf)
         End If
     End Sub
@@ -485,7 +485,7 @@ Friend Class TargetLayerItemConverter
     End Function
 
     Public Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As Type) As Boolean
-        If destinationType Is GetType(TargetLayerItem) Then Return True
+        If destinationType Is GetType(String) Then Return True
         Return MyBase.CanConvertTo(context, destinationType)
     End Function
 End Class

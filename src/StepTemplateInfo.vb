@@ -185,7 +185,7 @@ Partial Public Class StepTemplateInfo
 
 #Region "IComparable interface"
 	Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
-		Return (Me.ToString().ToLower().CompareTo(CType(obj, StepTemplateInfo).ToString().ToLower()))
+		Return (Me.ToStringInternal().ToLower().CompareTo(CType(obj, StepTemplateInfo).ToStringInternal().ToLower()))
 	End Function
 #End Region
 

@@ -16,7 +16,7 @@ Public Class TemplateItemEditor
         Dim tempSelectedTemplate As StepTemplateInfo
 
         tempSelectedTemplate = DirectCast(value, StepTemplateInfo)
-        Dim pSelectedTemplate As StepTemplateInfo = Nothing
+        Dim pSelectedTemplate As StepTemplateInfo = tempSelectedTemplate
 
         tDlg = New TemplateItemEditorDlg
 		tDlg.AddDataFrameConfig(StepConfiguration.Instance.GetAllDataFrames)
@@ -28,7 +28,7 @@ Public Class TemplateItemEditor
             ControlInvoked = True
 
             ' Any dialog result other than Cancel counts as acceptance. A cancelled dialog, or a
-            ' missing editor service, returns Nothing instead of the original value.
+            ' missing editor service, returns the original value.
             If editorService.ShowDialog(tDlg) <> DialogResult.Cancel Then
                 pSelectedTemplate = tDlg.GetSelectedTemplate()
             End If

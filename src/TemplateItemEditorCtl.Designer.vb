@@ -11,6 +11,7 @@ Partial Class TemplateItemEditorCtl
                 components.Dispose()
             End If
             'standard font objects
+            If boldFont IsNot Nothing Then boldFont.Dispose()
             boldFont = Nothing
 
         Finally

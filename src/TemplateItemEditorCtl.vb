@@ -234,7 +234,7 @@ Partial Public Class TemplateItemEditorCtl
                 pLayerNode = tvwLayers.Nodes.Item(pTemplate.LayerName)
                 If pLayerNode Is Nothing Then
                     If mbHostedInDesigner Then
-                        pLayerNode = tvwLayers.Nodes.Add(pTemplate.LayerName)
+                        pLayerNode = tvwLayers.Nodes.Add(pTemplate.LayerName, pTemplate.LayerName)
                         pLayerNode.NodeFont = boldFont
                         pLayerNode.Text += ""
                         pLayerNode.Tag = Nothing
@@ -249,7 +249,7 @@ Partial Public Class TemplateItemEditorCtl
             pTemplateNode = pLayerNode.Nodes.Item(pTemplate.TemplateName)
             If pTemplateNode Is Nothing Then
                 If mbHostedInDesigner Then
-                    pTemplateNode = pLayerNode.Nodes.Add(pTemplate.TemplateName)
+                    pTemplateNode = pLayerNode.Nodes.Add(pTemplate.TemplateName, pTemplate.TemplateName)
                     pTemplateNode.Tag = Nothing
                 End If
             End If

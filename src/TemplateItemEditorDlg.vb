@@ -194,6 +194,8 @@ Public Class TemplateItemEditorDlg
 
     Private Sub PopulateLayerListWithLayers(ByVal sText As String)
         Dim pDataFrameConfig As DataFrameConfig = DirectCast(cmbDataFrame.SelectedItem, DataFrameConfig)
+        ' With no data frame configured nothing is selected and there are no layers to list.
+        If pDataFrameConfig Is Nothing Then Return
 
         ctrlTemplates.PopulateLayerListWithLayers(pDataFrameConfig.Layers, pDataFrameConfig.CompositeTemplates, sText)
     End Sub

@@ -97,6 +97,21 @@ Public Class CommandEditorTests
     <Fact>
     Public Sub AddsAGeoprocessingTool()
         Dim pStep As New StepInfo("Buffer the poles")
+        ' Closed by its window's close button after a filter emptied the tree: nothing is taken,
+        ' and the editor gives back the step's own tools.
+        Dim pClosed As GPItemEventArgs = Nothing
+        Assert.NotNull(EditorHost.Edit(pStep, "Geoprocessing",
+            Sub(ctl)
+                Dim pDlg As GPItemEditorDlg = CType(ctl, GPItemEditorDlg)
+                AddHandler pDlg.TAFormClosing, Sub(s, e) pClosed = e
+                pDlg.tvwTools.SelectedNode = pDlg.tvwTools.Nodes(0).Nodes(0)
+                EditorHost.Raise(pDlg.tvwTools, "OnDoubleClick", EventArgs.Empty)
+                pDlg.edtItemShow.Text = "Clip"
+                Assert.False(pDlg.btnDescription.Enabled)
+            End Sub))
+        Assert.True(pClosed.Cancelled)
+        Assert.Empty(pClosed.CommandItems)
+
         Dim pNew As Object = EditorHost.Edit(pStep, "Geoprocessing",
             Sub(ctl)
                 Dim dlg As GPItemEditorDlg = CType(ctl, GPItemEditorDlg)

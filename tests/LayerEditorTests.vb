@@ -78,6 +78,17 @@ Public Class LayerEditorTests
         Dim pLayer As LayerInfo = pStep.LayerInfo(0)
         Assert.Equal(StepInfo.enumChangeState.On, pLayer.Selectable)
         Assert.Equal(StepInfo.enumChangeState.Unchanged, pLayer.Visibility)
+
+        ' Reset Layer in a dialog given no step selection resets the set value.
+        Using dlg As New LayerItemEditorDlg
+            dlg.AddDataFrameConfig(StepConfiguration.Instance.GetAllDataFrames)
+            EditorHost.ShowDialog(dlg, Sub(ctl)
+                                           dlg.lvwLayers.Items(0).Selected = True
+                                           CType(dlg.gridLayers.SelectedObject, LayerInfo).AllSnapping = StepInfo.enumChangeState.On
+                                           dlg.btnResetLayer.PerformClick()
+                                           Assert.Equal(StepInfo.enumChangeState.Unchanged, CType(dlg.gridLayers.SelectedObject, LayerInfo).AllSnapping)
+                                       End Sub)
+        End Using
     End Sub
 
     ' The prompt never appeared: miPrevDataFrameSelIndex was never set to the frame shown.
@@ -102,6 +113,11 @@ Public Class LayerEditorTests
     <Fact>
     Public Sub TemplateEditorSetsTheTemplateWithItsDefaultConstructionTool()
         Dim pStep As New StepInfo("Place a pole")
+        Assert.Same(pStep.TemplateItem, EditorHost.Edit(pStep, "TemplateItem", Sub(ctl) CType(ctl, TemplateItemEditorDlg).btnCancel.PerformClick()))
+        Using dlg As New TemplateItemEditorDlg
+            ' With no data frame at all, Clear's empty template lists nothing.
+            dlg.SetTemplate(New StepTemplateInfo)
+        End Using
 
         pStep.TemplateItem = EditorHost.Edit(pStep, "TemplateItem", Sub(ctl)
                                                                         Dim dlg As TemplateItemEditorDlg = ctl
@@ -170,6 +186,10 @@ Public Class LayerEditorTests
         For Each pAgent As SnapAgentInfo In pStep.SnapAgents
             Assert.Equal(StepInfo.enumChangeState.On, pAgent.Snap)
         Next
+        ' Cancel gives back the value it was given, and no value opens an empty list.
+        Assert.NotNull(EditorHost.Edit(pStep, "Snapping", Sub(ctl) CType(ctl, SnapAgentCollectionEditorDlg).btnCancel.PerformClick()))
+        Dim pHost As New EditorHost(pStep, Nothing, Sub(ctl) CType(ctl, SnapAgentCollectionEditorDlg).btnCancel.PerformClick())
+        Assert.NotNull(New SnappingItemEditor().EditValue(pHost, pHost, Nothing))
     End Sub
 
 End Class

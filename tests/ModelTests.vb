@@ -60,7 +60,9 @@ Public Class ModelTests
         Assert.Equal("Create New Feature", pConfig.GetEditTasks("Create Tasks")(0))
         Assert.Equal("Vertex", pConfig.GetSnapAgents("Sketch")(0))
         Assert.Equal("Zoom In", pConfig.GetCommandItems("Tools")(0).ToString)
+        Assert.Equal(1, pConfig.GetCommandItems(Nothing).Count)
         Assert.NotNull(pConfig.GetGPItem("Analysis Tools", "Buffer"))
+        Assert.Equal(1, pConfig.GetGPItems(Nothing).Count)
         Assert.Equal("g1", CType(pConfig.GetAllSnapCmds(0), SnapCommandItemConfig).msGuid)
         Assert.Equal("Point", pConfig.GetConstructionTools("Points")(0).ToString)
 
@@ -81,9 +83,9 @@ Public Class ModelTests
                 New SnapAgentCategoryConfig(Node("<snapagent><name>Vertex</name><category>Sketch</category></snapagent>"))}
             pItem.WriteToConfigXMLString(sBuf, " ")
         Next
-        Call New ArcCommandItemConfig(Node("<cmditem><progid>esriArcMapUI.ZoomInTool</progid><caption>Zoom In</caption></cmditem>")).WriteToXMLString(sBuf, " ", False)
-        Call New GPItemConfig(Node("<gpitem><name>Buffer</name><toolbox>Analysis Tools</toolbox></gpitem>")).WriteToXMLString(sBuf, " ", False)
-        Call New SnapCommandItemConfig(Node("<snapcmditem><guid>g1</guid><caption>Vertex</caption></snapcmditem>")).WriteToXMLString(sBuf, " ", False)
+        Call New ArcCommandItemConfig(Node("<cmditem><progid>esriArcMapUI.ZoomInTool</progid><caption>Zoom &amp; Pan</caption></cmditem>")).WriteToXMLString(sBuf, " ", False)
+        Call New GPItemConfig(Node("<gpitem><name>Buffer</name><toolbox>Analysis &amp; Tools</toolbox></gpitem>")).WriteToXMLString(sBuf, " ", False)
+        Call New SnapCommandItemConfig(Node("<snapcmditem><guid>g1</guid><caption>Vertex &amp; Edge</caption></snapcmditem>")).WriteToXMLString(sBuf, " ", False)
         Call New ConstructionToolItemConfig(Node("<constructiontask><guid>t1</guid><constructioncategory>Points</constructioncategory></constructiontask>")).WriteToXMLString(sBuf, " ", False)
         Dim pDoc As XmlNode = Node(sBuf.Append("</config>").ToString)
 
@@ -94,9 +96,9 @@ Public Class ModelTests
         Assert.Equal(2, New CompositeTemplateItemConfig(pDoc.SelectSingleNode("CTemplate")).Templates.Count)
         Assert.Equal("Create Tasks", New EditTaskCategoryConfig(pDoc.SelectSingleNode("edittask")).Category)
         Assert.Equal("Vertex", New SnapAgentCategoryConfig(pDoc.SelectSingleNode("snapagent")).SnapAgents(0))
-        Assert.Equal("Zoom In", New ArcCommandItemConfig(pDoc.SelectSingleNode("cmditem")).msCaption)
-        Assert.Equal("Analysis Tools", New GPItemConfig(pDoc.SelectSingleNode("gpitem")).msToolbox)
-        Assert.Equal("Vertex", New SnapCommandItemConfig(pDoc.SelectSingleNode("snapcmditem")).msCaption)
+        Assert.Equal("Zoom & Pan", New ArcCommandItemConfig(pDoc.SelectSingleNode("cmditem")).msCaption)
+        Assert.Equal("Analysis & Tools", New GPItemConfig(pDoc.SelectSingleNode("gpitem")).msToolbox)
+        Assert.Equal("Vertex & Edge", New SnapCommandItemConfig(pDoc.SelectSingleNode("snapcmditem")).msCaption)
         Assert.Equal("Points", New ConstructionToolItemConfig(pDoc.SelectSingleNode("constructiontask")).msConstructionCategory)
     End Sub
 

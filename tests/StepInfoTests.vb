@@ -14,7 +14,8 @@ Public Class StepInfoTests
     Public Sub ReadsAStepFromWorkflowXmlAndWritesItBack()
         Dim pStep As New StepInfo(Node("<task_step><name>Digitize poles</name><description>Add the poles</description>" &
             "<dataframe>Layers</dataframe><edit_task>Create New Feature</edit_task>" &
-            "<arcmapcmditem>esriArcMapUI.ZoomInTool;Tools</arcmapcmditem><arcmapgpitem>Analysis Tools;Buffer</arcmapgpitem></task_step>"))
+            "<arcmapcmditem params=""-x &amp; &quot;y&quot;"">esriArcMapUI.ZoomInTool;Tools</arcmapcmditem><arcmapgpitem>Analysis Tools;Buffer</arcmapgpitem>" &
+            "<targetlayer><name>Poles</name><subtype>Steel &amp; Wood</subtype></targetlayer></task_step>"))
 
         Dim sBuf As New StringBuilder
         pStep.WriteToWorkflowXMLString(sBuf, False, "")
@@ -26,6 +27,8 @@ Public Class StepInfoTests
         Assert.Equal("Create New Feature", pBack.SelectSingleNode("edit_task").InnerText)
         Assert.Equal("esriArcMapUI.ZoomInTool;Tools", pBack.SelectSingleNode("arcmapcmditem").InnerText.Trim)
         Assert.Equal("Analysis Tools;Buffer", pBack.SelectSingleNode("arcmapgpitem").InnerText.Trim)
+        Assert.Equal("-x & ""y""", pBack.SelectSingleNode("arcmapcmditem/@params").Value)
+        Assert.Equal("Steel & Wood", pBack.SelectSingleNode("targetlayer/subtype").InnerText)
     End Sub
 
     <Fact>
@@ -36,6 +39,8 @@ Public Class StepInfoTests
         Dim pProp As System.ComponentModel.PropertyDescriptor = System.ComponentModel.TypeDescriptor.GetProperties(pStep)("EditTask")
         Assert.True(pProp.IsReadOnly)
         Assert.IsNotType(Of EditTaskEditor)(pProp.GetEditor(GetType(System.Drawing.Design.UITypeEditor)))
+        ' Properties of other types stay editable.
+        Assert.False(System.ComponentModel.TypeDescriptor.GetProperties(GetType(Label))("Text").IsReadOnly)
         pStep.ReadOnly = False
         pStep.UpdatePropertyGridAttributes()
         pProp = System.ComponentModel.TypeDescriptor.GetProperties(pStep)("EditTask")
@@ -56,6 +61,7 @@ Public Class StepInfoTests
             Assert.IsType(Of LocalizedEnumConverter)(pEnum)
             Assert.Equal("Unchanged", pEnum.ConvertToString(StepInfo.enumChangeState.Unchanged))
             Assert.Equal(StepInfo.enumChangeState.On, pEnum.ConvertFromString("On"))
+            Assert.Equal("Friday", New LocalizedEnumConverter(GetType(DayOfWeek)).ConvertToString(DayOfWeek.Friday))
         Finally
             StepConfiguration.Instance.ClearAllDataFrames()
         End Try
