@@ -172,6 +172,7 @@ Public Class ReadWriteStepInfoStyle
         Dim formatter As New SoapFormatter
         formatter.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
         formatter.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
+        StyleTypeBinder.Restrict(formatter)
 
         Dim singlestyle As StepInfoStyle = Nothing
         Dim lStyles As StepInfoStyleList = Nothing
@@ -265,6 +266,7 @@ Public Class ReadWriteStepInfoStyle
         Dim formatter As New SoapFormatter
         formatter.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
         formatter.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
+        StyleTypeBinder.Restrict(formatter)
 
         Dim mgrStyleList As StepInfoStyleList = Nothing
         Dim strm As FileStream = Nothing
@@ -302,7 +304,7 @@ Public Class ReadWriteStepInfoStyle
             'add style
             'serialize list 
             Try
-                strm = New FileStream(sTargetFile, FileMode.Open, FileAccess.Read)
+                strm = New FileStream(sTargetFile, FileMode.OpenOrCreate, FileAccess.Read)
                 If strm.Length > 0 Then
                     mgrStyleList = CType(formatter.Deserialize(strm), esriApps.StepInfoStyleList)
                 Else
@@ -391,7 +393,7 @@ Public Class ReadWriteStepInfoStyle
             For Each pStepInfoStyle As StepInfoStyle In pStyles
                 If pStepInfoStyle.Reserved = False Then
                     CustomStyles.Add(pStepInfoStyle)
-                    pStepInfoStyle.SetFileName(StyleManager.CustomStyleFile)
+                    pStepInfoStyle.SetFileName(sTargetFile)
                 End If
             Next
             Return ExportStylesToFile(CustomStyles, sTargetFile)
@@ -484,6 +486,7 @@ Public Class ReadWriteStepInfoStyle
             Dim formatter As New SoapFormatter
             formatter.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
             formatter.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
+            StyleTypeBinder.Restrict(formatter)
 
             Dim strm As FileStream = Nothing
 
@@ -552,6 +555,7 @@ Public Class ReadWriteStepInfoStyle
         Dim formatter As New SoapFormatter
         formatter.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
         formatter.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
+        StyleTypeBinder.Restrict(formatter)
 
         Dim singlestyle As StepInfoStyle = Nothing
         Dim strm As FileStream = Nothing
@@ -586,6 +590,52 @@ Public Class ReadWriteStepInfoStyle
     Protected Shared Sub LogException(ByVal sMsg As String, ByVal ex As Exception)
         logger.NewLogger.DefaultLogger.LogException(sMsg, ex)
     End Sub
+
+#End Region
+
+#Region "Types a style file may hold"
+
+    ''' <summary>
+    ''' Lets a formatter create only the types a style file holds: the style list, its styles and
+    ''' their images, colors and values. Any other type named in a file is refused before it is made.
+    ''' Mono asks the binder only about types outside mscorlib, so the same check also serves as the
+    ''' surrogate selector, which Mono asks about every type it reads.
+    ''' </summary>
+    Private Class StyleTypeBinder
+        Inherits SerializationBinder
+        Implements ISurrogateSelector
+
+        Private Shared ReadOnly mAllowedTypes As Type() = {GetType(esriApps.StepInfoStyleList), GetType(esriApps.StepInfoStyle), _
+            GetType(ArrayList), GetType(Object()), GetType(System.Drawing.Bitmap), GetType(System.Drawing.Imaging.Metafile), _
+            GetType(System.Drawing.Color), GetType(String), GetType(Byte()), GetType(Boolean), GetType(Short), GetType(Integer), GetType(Long)}
+
+        Public Shared Sub Restrict(ByVal formatter As SoapFormatter)
+            Dim pBinder As New StyleTypeBinder
+            formatter.Binder = pBinder
+            formatter.SurrogateSelector = pBinder
+        End Sub
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each pType As Type In mAllowedTypes
+                If pType.FullName = typeName Then Return pType
+            Next
+            Throw New SerializationException("A style file may not hold the type '" & typeName & "'.")
+        End Function
+
+        Public Function GetSurrogate(ByVal type As Type, ByVal context As StreamingContext, ByRef selector As ISurrogateSelector) As ISerializationSurrogate Implements ISurrogateSelector.GetSurrogate
+            If Array.IndexOf(mAllowedTypes, type) < 0 Then Throw New SerializationException("A style file may not hold the type '" & type.FullName & "'.")
+            selector = Nothing
+            Return Nothing
+        End Function
+
+        Public Sub ChainSelector(ByVal selector As ISurrogateSelector) Implements ISurrogateSelector.ChainSelector
+            Throw New NotSupportedException
+        End Sub
+
+        Public Function GetNextSelector() As ISurrogateSelector Implements ISurrogateSelector.GetNextSelector
+            Return Nothing
+        End Function
+    End Class
 
 #End Region
 

@@ -25,7 +25,7 @@ Public Class StepInfoStyle
     Protected mFontUnderline As Boolean
     ''' <summary>
     ''' Binary deserialization leaves NonSerialized fields at their defaults, so OnDeserialization
-    ''' has to reset the indexes.
+    ''' has to reset the file name and the indexes.
     ''' </summary>
     <NonSerialized()> _
     Protected msFileName As String
@@ -96,6 +96,7 @@ Public Class StepInfoStyle
     <DefaultValue("")> _
     <LocalizedDisplayName("StyleName"), LocalizedDescription("DescAttStyleName")> _
     <Browsable(True)> _
+    <ReadOnlyAttribute(False)> _
     Public Property Name() As String
         Get
             Return msName
@@ -115,6 +116,7 @@ Public Class StepInfoStyle
     <DefaultValue("")> _
     <ParenthesizePropertyName(True)> _
     <XmlIgnore()> _
+    <ReadOnlyAttribute(False)> _
     Public ReadOnly Property FileName() As String
         Get
             Return msFileName
@@ -278,6 +280,7 @@ Public Class StepInfoStyle
     <Browsable(True)> _
     <XmlIgnore()> _
     <ParenthesizePropertyName(True)> _
+    <ReadOnlyAttribute(False)> _
     Public ReadOnly Property Reserved() As Boolean
         Get
             Return mbIsReserved
@@ -295,6 +298,7 @@ Public Class StepInfoStyle
     <LocalizedDescription("DescAttStyleImage")> _
     <Editor(GetType(System.Drawing.Design.ImageEditor), GetType(System.Drawing.Design.UITypeEditor))> _
     <DefaultValue(GetType(Image), "None")> _
+    <ReadOnlyAttribute(False)> _
     Public Property DefaultImage() As Image
         Get
             Return mimgImage
@@ -319,6 +323,7 @@ Public Class StepInfoStyle
      <LocalizedDisplayName("StyleSelectedImage")> _
      <LocalizedDescription("DescAttStyleSelectedImage")> _
      <Editor(GetType(System.Drawing.Design.ImageEditor), GetType(System.Drawing.Design.UITypeEditor))> _
+     <ReadOnlyAttribute(False)> _
     Public Property SelectedImage() As Image
         Get
             Return mimgSelImage
@@ -339,6 +344,7 @@ Public Class StepInfoStyle
     <LocalizedDisplayName("StyleOpenImage")> _
     <LocalizedDescription("DescAttStyleParentImage")> _
     <Editor(GetType(System.Drawing.Design.ImageEditor), GetType(System.Drawing.Design.UITypeEditor))> _
+    <ReadOnlyAttribute(False)> _
    Public Property OpenImage() As Image
         Get
             Return mimgOpenImage
@@ -360,6 +366,7 @@ Public Class StepInfoStyle
     <DefaultValue(GetType(Color), "clWindow")> _
     <XmlElement("fontcolor")> _
     <Editor(GetType(System.Drawing.Design.ColorEditor), GetType(System.Drawing.Design.UITypeEditor))> _
+    <ReadOnlyAttribute(False)> _
     Public Property FontColor() As Color
         Get
             Return mFontColor
@@ -375,6 +382,7 @@ Public Class StepInfoStyle
     <LocalizedDisplayName("StyleTextBold")> _
     <LocalizedDescription("DescAttStyleTextBold")> _
     <XmlElement("fontbold")> _
+    <ReadOnlyAttribute(False)> _
     Public Property FontBold() As Boolean
         Get
             Return mFontBold
@@ -390,6 +398,7 @@ Public Class StepInfoStyle
     <LocalizedDisplayName("StyleTextItalics")> _
     <LocalizedDescription("DescAttStyleTextItalics")> _
     <XmlElement("fontitalics")> _
+    <ReadOnlyAttribute(False)> _
     Public Property FontItalics() As Boolean
         Get
             Return mFontItalics
@@ -443,7 +452,8 @@ Public Class StepInfoStyle
     Public Sub UpdatePropertyGridAttributes()
         ' Switches the grid between read-only and editable for browsable properties, based on the
         ' reserved flag. It changes attribute objects obtained per type rather than per instance,
-        ' so the setting applies to every StepInfoStyle shown until the next call.
+        ' so the setting applies to every StepInfoStyle shown until the next call. Each browsable
+        ' property declares its own ReadOnlyAttribute, so the framework's shared default is never changed.
         Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(Me.GetType)
         For Each prop As PropertyDescriptor In props
             If prop.Attributes.Contains(New BrowsableAttribute(True)) Then
@@ -487,7 +497,7 @@ Public Class StepInfoStyle
     Public Sub CopyStyleInfo(ByVal pStepInfoStyle As StepInfoStyle, ByVal bCopyFile As Boolean)
         msName = pStepInfoStyle.Name
         mbIsReserved = pStepInfoStyle.Reserved
-        msFileName = pStepInfoStyle.FileName
+        If bCopyFile Then msFileName = pStepInfoStyle.FileName
         If pStepInfoStyle.DefaultImage IsNot Nothing Then
             mimgImage = CType(pStepInfoStyle.DefaultImage.Clone, Image)
         Else
@@ -571,9 +581,11 @@ Public Class StepInfoStyle
         Return msName.Trim.ToLower.CompareTo(CType(obj, StepInfoStyle).Name.Trim.ToLower)
     End Function
     ''' <summary>
-    ''' Without this, restored indexes would be 0, a valid slot, instead of -1 meaning unassigned.
+    ''' Without this, restored indexes would be 0, a valid slot, instead of -1 meaning unassigned,
+    ''' and the file name Nothing instead of empty, meaning not yet saved to a file.
     ''' </summary>
     Public Sub OnDeserialization(ByVal sender As Object) Implements System.Runtime.Serialization.IDeserializationCallback.OnDeserialization
+        msFileName = ""
         miIndex = -1
         miSelIndex = -1
         miOpenIndex = -1

@@ -14,7 +14,7 @@ Public Class StepInfoStyleItemEditor
         Dim selectedObject As StepNodeStyleInfo = Nothing
         ' Nothing is accepted; a value of any other type makes CType throw.
         selectedObject = CType(value, StepNodeStyleInfo)
-        selectedStepInfoStyle = Nothing
+        selectedStepInfoStyle = value
         'Reset session styles - none have been modified
         StepConfiguration.Instance.StyleManager.ResetSessionStyleLists()
         sie = New StepInfoStyleItemEditorDlg
@@ -23,12 +23,11 @@ Public Class StepInfoStyleItemEditor
         If selectedObject IsNot Nothing AndAlso selectedObject.Style IsNot Nothing Then sie.LoadCurrentStyle(selectedObject)
         'Gets a reference to the editor service that drives the property grid, and lets you display custom UI for your type
         edSvc = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
-        ' Without an editor service the dialog is never shown and Nothing is returned.
+        ' Without an editor service the dialog is never shown and the incoming value is returned.
         If edSvc IsNot Nothing Then
             'Display the interface
             If edSvc.ShowDialog(sie) <> DialogResult.Cancel Then
-                ' On Cancel this stays Nothing, so the method returns Nothing rather than the
-                ' incoming value.
+                ' On Cancel this keeps the incoming value, so the grid leaves the property as it was.
                 selectedStepInfoStyle = sie.CurrentStepInfoStyle
             End If
             'Update indeces after change to styles/selected style

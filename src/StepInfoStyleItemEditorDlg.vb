@@ -209,6 +209,8 @@ Public Class StepInfoStyleItemEditorDlg
 
         pImportStyles = New frmImportExportStyles(pList)
         pImportStyles.ShowDialog()
+        ' Its selection stays readable once the closed form is disposed.
+        pImportStyles.Dispose()
 
         ' Nothing here means no style was chosen, so nothing is written or added.
         If pImportStyles.SelectedStyles Is Nothing Then
@@ -425,10 +427,10 @@ Public Class StepInfoStyleItemEditorDlg
     Private Sub RefreshCombo()
         Dim pList As ArrayList, pItem As Object
 
-        mbIgnoreEvents = True
         mbNameWasChanged = False
 
         If cmbStyleList.Items.Count <= 0 Then Exit Sub
+        mbIgnoreEvents = True
 
         ' The items are copied first, since Clear empties the collection. Re-adding them with
         ' Sorted on places a renamed style by its new text.

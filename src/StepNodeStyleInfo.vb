@@ -14,7 +14,7 @@
     End Sub
 
     Public Sub Remove(ByVal pStepInfoStyle As StepInfoStyle)
-        If (Contains(pStepInfoStyle.Name)) Then
+        If (List.Contains(pStepInfoStyle)) Then
             List.Remove(pStepInfoStyle)
         End If
     End Sub

@@ -232,7 +232,7 @@ Public Class StyleManager
 
         ' check if the system style folder is multiple folders, separated by " , "
 
-        If sStyleFolder.IndexOf(",".ToCharArray) > 0 Then
+        If sStyleFolder.IndexOf(",".ToCharArray) >= 0 Then
             Dim sStyleFolders As String() = sStyleFolder.Split(",".ToCharArray)
             ' create a reader for each folder
             For Each sPath In sStyleFolders
@@ -736,7 +736,7 @@ Public Class StyleManager
 				If msCurrentFolder.Length = 0 Then
                     ' current application path
                     'Return Application path by default to keep backward compatibility in the current release.
-                    msCurrentFolder = Application.ExecutablePath
+                    msCurrentFolder = Application.StartupPath
                 End If
 			End If
 			msCurrentFolder = FileName.EnsureHasTrailingSeparator(msCurrentFolder)

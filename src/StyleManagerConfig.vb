@@ -15,9 +15,9 @@ Public Class StyleManagerConfig
     Public Property StepInfoStyleFolder() As String
         Get
             Dim DefaultPath As String = "C:\Program Files\Esri\Task Assistant Manager\Data\Resources\Styles"
-            ' With no stored setting, the built-in default path is returned as is, with no
-            ' existence check and no trailing separator added.
-            If MyBase.mpParams.HasParameter("StepInfoStyleFolder") = False Then Return DefaultPath
+            ' With no stored setting, the built-in default path is returned with no existence
+            ' check, but with a trailing separator like any other.
+            If MyBase.mpParams.HasParameter("StepInfoStyleFolder") = False Then Return Esri.Apf.Common.IO.FileName.EnsureHasTrailingSeparator(DefaultPath)
             Dim sValue As String = MyBase.mpParams.ReadString("StepInfoStyleFolder")
             'validate path.  If invalid, use the install path
             If System.IO.Directory.Exists(sValue) = False Then

@@ -11,6 +11,7 @@ Partial Class frmImportExportStyles
         'Remove the reference to the image list from the tree view before clearing it
         tvwStyles.ImageList = Nothing
         mpImageList.Images.Clear()
+        mpImageList.Dispose()
         mpImageList = Nothing
         MyBase.Dispose(disposing)
     End Sub

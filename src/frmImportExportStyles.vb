@@ -53,6 +53,7 @@ Public Class frmImportExportStyles
     'Specifying workflow definition to re-stricte the impots/exports to the styles used in the workflow
     Public Sub SetWorkflowStyles(ByVal sWorkflowStyles As Collections.Specialized.StringCollection)
         mWorkflowStyles = sWorkflowStyles
+        mbWorkflowOnly = True
     End Sub
 
     'We expose the selected styles

@@ -273,11 +273,11 @@ Public Class frmStyleManager
         mbNameWasChanged = False
     End Sub
     Private Sub RefreshCombo()
-        mbIgnoreEvents = True
         ' the style name was changed in the property value changed code below
         mbNameWasChanged = False
         ' repopulate the combo box
         If cmbStyleList.Items.Count <= 0 Then Exit Sub
+        mbIgnoreEvents = True
         ' The items are copied first because Clear empties the collection being re-added.
         Dim pList As New ArrayList(cmbStyleList.Items)
         Dim pSelectedItem As Object
@@ -441,8 +441,10 @@ Public Class frmStyleManager
         Try
             Dim frm As New frmImportExportStyles(mpManager)
             frm.ShowDialog()
+            frm.Dispose()
             frm = Nothing
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, sExportStylesCaption)
         End Try
 
     End Sub
@@ -505,6 +507,8 @@ Public Class frmStyleManager
         'call the form to display styles and get user input
         Dim pForm As New frmImportExportStyles(sStyleList)
         pForm.ShowDialog()
+        ' Its selection stays readable once the closed form is disposed.
+        pForm.Dispose()
 
         ' Nothing is taken as a cancelled selection, so the style folder is not updated.
         If pForm.SelectedStyles Is Nothing Then
@@ -576,10 +580,10 @@ Public Class frmStyleManager
             oGraphics = System.Drawing.Graphics.FromHwnd(Me.Handle)
         End If
 
-        iDepth = 0
         x = 0
         xMax = 0
         For Each oCurEntry In oCurEnum
+            iDepth = 0
             oGridEntry = oCurEntry.Parent
             While Not oGridEntry Is Nothing
                 oGridEntry = oGridEntry.Parent
@@ -595,6 +599,7 @@ Public Class frmStyleManager
 
             End If
         Next
+        oGraphics.Dispose()
         ' MoveSplitterTo is a non-public method on the grid view. The widest label plus margin
         ' becomes the splitter position.
         MoveSplitterTo(oPropertyGridView, xMax)

@@ -90,6 +90,7 @@ Public Class StyleTests
         Dim pResult As StepNodeStyleInfo = CType(EditorHost.Edit(pStep, "Style", Sub(ctl)
             Dim dlg As StepInfoStyleItemEditorDlg = CType(ctl, StepInfoStyleItemEditorDlg)
             Assert.Equal("Task", dlg.cmbStyleList.Text)
+            Assert.False(ComponentModel.TypeDescriptor.GetProperties(GetType(Label))("Text").IsReadOnly)
             dlg.btnNew.PerformClick()
             Dim pNew As StepInfoStyle = CType(dlg.PropertyGrid1.SelectedObject, StepInfoStyle)
             EditInGrid(dlg.PropertyGrid1, "Name", "Survey18")
@@ -124,9 +125,13 @@ Public Class StyleTests
         pManager.Add(pSaved)
         Assert.True(pManager.SaveStyle(pSaved, False))
         Dim sImport As String = StyleFile(NewFolder, "Pipes18")
+        Dim pStep As New StepInfo("Lay pipes")
+        pStep.NodeStyle = CType(ReadWriteStepInfoStyle.ReadStylesFromFile(sImport)(0), StepInfoStyle)
 
-        EditorHost.Edit(New StepInfo("Lay pipes"), "Style", Sub(ctl)
+        Dim pResult As Object = EditorHost.Edit(pStep, "Style", Sub(ctl)
             Dim dlg As StepInfoStyleItemEditorDlg = CType(ctl, StepInfoStyleItemEditorDlg)
+            EditInGrid(dlg.PropertyGrid1, "Bold", True)
+            dlg.btnReset.PerformClick()
             AnswerFileDialog(sImport)
             AnswerStyleList()
             EditorHost.WhenShown("MessageBoxForm", Sub(f) EditorHost.ClickButton(f, "OK"))
@@ -134,6 +139,7 @@ Public Class StyleTests
             dlg.btnCancel.PerformClick()
         End Sub)
 
+        Assert.Same(pStep.NodeStyle, CType(pResult, StepNodeStyleInfo).Style)
         Assert.True(CustomFile.FindStyle("Pipes18").FontBold)
         Forget("Pipes18")
     End Sub
@@ -175,6 +181,11 @@ Public Class StyleTests
             frm.btnClose.PerformClick()
         End Sub)
 
+        Dim pWorkflowList As New frmImportExportStyles(ReadWriteStepInfoStyle.ReadStylesFromFile(StyleFile(NewFolder, "Valve19", "Hydrant19")))
+        pWorkflowList.SetWorkflowStyles(New Collections.Specialized.StringCollection From {"Hydrant19"})
+        EditorHost.ShowDialog(pWorkflowList, Sub(f) Assert.Equal(1, pWorkflowList.tvwStyles.Nodes.Count))
+        pWorkflowList.Dispose()
+
         Dim asExported As List(Of String) = Names(ReadWriteStepInfoStyle.ReadStylesFromFile(sExport))
         Assert.Contains("Survey19", asExported)
         Assert.Contains("Inspection19", asExported)
@@ -214,6 +225,9 @@ Public Class StyleTests
         Dim pReader As New StyleManager
         pReader.ReadStyles(StyleManager.CustomStylePath, False, False)
         Assert.True(pReader.StyleExists("Api20"))
+        Dim pJoined As New StyleManager
+        pJoined.ReadStyles("," & StyleManager.CustomStylePath, True, False)
+        Assert.True(pJoined.StyleExists("Api20"))
 
         Dim pUnsaved As New StepInfoStyle("Temp20")
         pUnsaved.IsDirty = True
@@ -231,8 +245,21 @@ Public Class StyleTests
         Assert.Equal({"Api20", "Extra20"}, Names(ReadWriteStepInfoStyle.ReadStylesFromFile(sFile)))
         Assert.True(ReadWriteStepInfoStyle.RemoveStyleFromFile(pExtra))
         Assert.Equal({"Api20"}, Names(ReadWriteStepInfoStyle.ReadStylesFromFolder(sFolder)))
+        Dim sNewFile As String = IO.Path.Combine(NewFolder, "New20.TMStyle")
+        Assert.True(ReadWriteStepInfoStyle.WriteStyleToFile(New StepInfoStyle("New20"), sNewFile))
+        Assert.Equal({"New20"}, Names(ReadWriteStepInfoStyle.ReadStylesFromFile(sNewFile)))
         Assert.True(ReadWriteStepInfoStyle.RemoveStyleFromFile(pNew))
         Assert.DoesNotContain("Api20", Names(CustomFile))
+
+        ' With no stored folder setting the built-in folder is given with a trailing separator, as any other.
+        Dim sSettings As String = Esri.Apf.Common.Config.AppConfigParams.SettingsFile
+        Dim sKept As String = IO.File.ReadAllText(sSettings)
+        IO.File.WriteAllText(sSettings, "<settings/>")
+        Try
+            Assert.Matches("[\\/]$", New StyleManagerConfig().StepInfoStyleFolder)
+        Finally
+            IO.File.WriteAllText(sSettings, sKept)
+        End Try
     End Sub
 
     <Fact>
