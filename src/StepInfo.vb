@@ -843,27 +843,26 @@ Partial Public Class StepInfo
         ' <IsReadOnly>k__BackingField) is written through reflection. The descriptors come from TypeDescriptor.GetProperties on the type, so the
         ' change reaches every StepInfo shown in a grid, not only this one. Every browsable property
         ' declares its own ReadOnlyAttribute, so the framework's shared default is never changed.
-        Dim ranowfield As Reflection.FieldInfo = If(ra.GetType().GetField("isReadOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ra.GetType().GetField("<IsReadOnly>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
-        ranowfield.SetValue(ra, Not mbCanEditStep)
+        Dim raField As Reflection.FieldInfo = If(ra.GetType().GetField("isReadOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ra.GetType().GetField("<IsReadOnly>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
+        raField.SetValue(ra, Not mbCanEditStep)
 
         Dim ea As EditorAttribute = dscr.Attributes(GetType(EditorAttribute))
         If Not ea Is Nothing Then
           ' Mono keeps the editor type name in <EditorTypeName>k__BackingField.
-          Dim trt As Reflection.FieldInfo = If(ea.GetType().GetField("typeName", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ea.GetType().GetField("<EditorTypeName>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
+          Dim eaField As Reflection.FieldInfo = If(ea.GetType().GetField("typeName", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), ea.GetType().GetField("<EditorTypeName>k__BackingField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
           ' Records the current editor type name under the property name before it may be
           ' replaced. The restore branch below reads this record back.
-          StepInfoEditorAttributes.Instance.AddEditorAttribute(dscr.Name, trt.GetValue(ea).ToString())
+          StepInfoEditorAttributes.Instance.AddEditorAttribute(dscr.Name, eaField.GetValue(ea).ToString())
           'if readonly, replace editor with one that does nothing
           If Not mbCanEditStep Then
             ' EditorBaseTypeName names the base editor type, so the grid no longer opens the
             ' property's custom editor while the step is read-only.
-            trt.SetValue(ea, ea.EditorBaseTypeName)
+            eaField.SetValue(ea, ea.EditorBaseTypeName)
           Else
             Try
               ' If no editor name was recorded for this property, the lookup throws and the editor
               ' is left as it is.
-              Dim sVal As String = StepInfoEditorAttributes.Instance.mList(dscr.Name).ToString
-              trt.SetValue(ea, sVal)
+              eaField.SetValue(ea, StepInfoEditorAttributes.Instance.mList(dscr.Name).ToString)
             Catch ex As Exception
             End Try
           End If
@@ -1044,19 +1043,19 @@ Partial Public Class StepInfo
     Dim descnode As XmlNode
     Dim pEnum As XmlNodeList
     Dim elem As XmlNode
-    Dim sLowerKey As String
-    Dim param As GPItemConfig
-    Dim mbDefinedSnapCmds As Boolean = False
-    Dim mbDefinedSnapAgents As Boolean = False
+    Dim sKey As String
+    Dim gpitem As GPItemConfig
+    Dim bDefinedSnapCmds As Boolean = False
+    Dim bDefinedSnapAgents As Boolean = False
     descrtfnode = Nothing : descnode = Nothing
     ' Selects the direct child elements except task_step. Element names are matched
-    ' case-sensitively, despite the variable name.
+    ' case-sensitively.
     pEnum = pNode.SelectNodes("*[name() != 'task_step']")
     For Each elem In pEnum
-      sLowerKey = elem.Name
+      sKey = elem.Name
       ' For single values, the last matching element wins. Layers, commands and GP items
       ' accumulate in document order.
-      Select Case sLowerKey
+      Select Case sKey
         Case "name"
           msName = elem.InnerText
 
@@ -1078,14 +1077,14 @@ Partial Public Class StepInfo
 
         Case "style"
           Dim sStyleName As String = elem.InnerText
-          Dim mpstyle As StepInfoStyle = StepConfiguration.Instance.StyleManager.FindStyle(sStyleName)
+          Dim pStyle As StepInfoStyle = StepConfiguration.Instance.StyleManager.FindStyle(sStyleName)
           ' An unknown style name is created and added to the shared StyleManager, so later steps
           ' with the same name reuse that style.
-          If mpstyle Is Nothing Then
-            mpstyle = ReadWriteStepInfoStyle.MakeStyle(sStyleName, True)
-            StepConfiguration.Instance.StyleManager.Add(mpstyle)
+          If pStyle Is Nothing Then
+            pStyle = ReadWriteStepInfoStyle.MakeStyle(sStyleName, True)
+            StepConfiguration.Instance.StyleManager.Add(pStyle)
           End If
-          mpNodeStyle = mpstyle
+          mpNodeStyle = pStyle
 
         Case "layer"
           Dim linfo As New LayerInfo(elem)
@@ -1094,10 +1093,10 @@ Partial Public Class StepInfo
         ' The element only marks that snapping is present. The collection parses it from the whole
         ' step node after the loop.
         Case "snapping"
-          mbDefinedSnapAgents = True
+          bDefinedSnapAgents = True
 
         Case "snap_cmd"
-          mbDefinedSnapCmds = True
+          bDefinedSnapCmds = True
 
         Case "arcmapcmditem"
           Dim cmditm As ArcCommandItemConfig
@@ -1119,8 +1118,8 @@ Partial Public Class StepInfo
           marrCmdItems.Add(cmditm)
 
         Case "arcmapgpitem"
-          param = New GPItemConfig(elem.InnerText.Trim)
-          marrGPItems.Add(param)
+          gpitem = New GPItemConfig(elem.InnerText.Trim)
+          marrGPItems.Add(gpitem)
       End Select
     Next
 
@@ -1132,11 +1131,11 @@ Partial Public Class StepInfo
     End If
     descrtfnode = Nothing : descnode = Nothing
 
-    If (mbDefinedSnapAgents) Then
+    If (bDefinedSnapAgents) Then
       mSnapAgents.PopulateFromWorkflowXmlNode(pNode)
     End If
 
-    If (mbDefinedSnapCmds) Then
+    If (bDefinedSnapCmds) Then
       mSnapCmds.PopulateFromWorkflowXmlNode(pNode)
     End If
 
@@ -1292,7 +1291,7 @@ Partial Public Class StepInfo
     'clear out any current errors
     ResetValidationItems()
 
-    Dim cmdels As IList
+    Dim arrConfigItems As IList
     Dim cmd As ArcCommandItemConfig
     Dim cmd2 As ArcCommandItemConfig
     Dim lyr As LayerItemConfig
@@ -1331,26 +1330,25 @@ Partial Public Class StepInfo
     End If
 
     If DataFrame.Length > 0 Then
-      cmdels = StepConfiguration.Instance.GetDataFrameNames
-      If Not cmdels.Contains(DataFrame) Then
+      arrConfigItems = StepConfiguration.Instance.GetDataFrameNames
+      If Not arrConfigItems.Contains(DataFrame) Then
         err = New ValidationItem(String.Format(My.Resources.sDataFrameDoesNotExist, DataFrame), enumValidationItemType.errDataFrame)
         mValidationItems.Add(err)
         ' With an unknown data frame, the layers are checked against all data frames, so missing
         ' layers are still reported.
-        cmdels = StepConfiguration.Instance.GetAllLayerItems()
+        arrConfigItems = StepConfiguration.Instance.GetAllLayerItems()
       Else
-        Dim sCurrentDataFrame As String = DataFrame
-        cmdels = StepConfiguration.Instance.GetLayerItems(sCurrentDataFrame)
+        arrConfigItems = StepConfiguration.Instance.GetLayerItems(DataFrame)
       End If
     Else
-      cmdels = StepConfiguration.Instance.GetAllLayerItems()
+      arrConfigItems = StepConfiguration.Instance.GetAllLayerItems()
     End If
 
     'check the layer infos
     Dim linfo As LayerInfo
     For Each linfo In Me.LayerInfo
       bFound = False
-      For Each lyr In cmdels
+      For Each lyr In arrConfigItems
         ' Layer, command, GP item, edit task, snap agent and construction tool names are all
         ' compared ignoring case.
         If lyr.LayerName.ToLower.CompareTo(linfo.Name.ToLower) = 0 Then
@@ -1378,7 +1376,7 @@ Partial Public Class StepInfo
           bFound = True
         Else
           'must test for a targetlayer if the target layer wasn't None
-          For Each lyr In cmdels
+          For Each lyr In arrConfigItems
             If lyr.LayerName.ToLower.CompareTo(TargetLayer.TargetLayer.ToLower) = 0 Then
               bFound = True
               Exit For
@@ -1393,10 +1391,10 @@ Partial Public Class StepInfo
     End If
 
     'check the command infos
-    cmdels = StepConfiguration.Instance.GetAllCommandItems()
+    arrConfigItems = StepConfiguration.Instance.GetAllCommandItems()
     For Each cmd In CommandItems
       bFound = False
-      For Each cmd2 In cmdels
+      For Each cmd2 In arrConfigItems
         If (cmd2.msProgId).ToLower.CompareTo((cmd.msProgId).ToLower) = 0 Then
           bFound = True
           Exit For
@@ -1409,10 +1407,10 @@ Partial Public Class StepInfo
     Next
 
     'check the gp infos
-    cmdels = StepConfiguration.Instance.GetAllGPItems
+    arrConfigItems = StepConfiguration.Instance.GetAllGPItems
     For Each gp In GPItems
       bFound = False
-      For Each gp2 In cmdels
+      For Each gp2 In arrConfigItems
         If (gp2.msName).ToLower.CompareTo((gp.msName).ToLower) = 0 Then
           bFound = True
           Exit For
@@ -1504,10 +1502,10 @@ Partial Public Class StepInfo
 
 
         If mTemplateItem.ConstructionTool.Tool.Length > 0 Then
-          cmdels = StepConfiguration.Instance.GetAllConstructionTools
+          arrConfigItems = StepConfiguration.Instance.GetAllConstructionTools
           bFound = False
           Dim cc As ConstructionToolItemConfig
-          For Each cc In cmdels
+          For Each cc In arrConfigItems
             ' Construction tools are matched by their Guid string.
             If cc.msGuid.ToLower.CompareTo(mTemplateItem.ConstructionTool.Tool.ToLower) = 0 Then
               bFound = True
@@ -1529,10 +1527,10 @@ Partial Public Class StepInfo
     ' Snap agents are checked only in classic mode. Snap commands are never checked here.
     If bUsingClassicSnapping Then
       'check the snap agents if we are using them
-      cmdels = StepConfiguration.Instance.GetAllSnapAgents
+      arrConfigItems = StepConfiguration.Instance.GetAllSnapAgents
       For Each sa As SnapAgentInfo In Me.SnapAgents
         bFound = False
-        For Each sAgent As String In cmdels
+        For Each sAgent As String In arrConfigItems
           If sAgent.ToLower.CompareTo(sa.SnapAgent.ToLower) = 0 Then
             bFound = True
             Exit For
@@ -1656,7 +1654,7 @@ Partial Public Class StepInfo
     Dim itm As Object
     Dim cc As CompositeTemplateItemConfig
     Dim lyr2 As LayerItemConfig
-    Dim fr As System.Collections.IList
+    Dim arrLayerItems As System.Collections.IList
     Dim strcol2 As Collections.Specialized.StringCollection
     Dim strcol3 As Collections.Specialized.StringCollection
     '
@@ -1664,10 +1662,10 @@ Partial Public Class StepInfo
     ' A layer lists the child templates of a composite with this suffix. For example, child "Pole"
     ' must appear as "Pole#composite#". The comparison ignores case.
     sFinalTemplate = sChildTemplateName + "#composite#"
-    fr = StepConfiguration.Instance.GetLayerItems(sDataFrameName) 'full layer list
+    arrLayerItems = StepConfiguration.Instance.GetLayerItems(sDataFrameName) 'full layer list
     ' Returns the first layer in the data frame that carries the composite with this child, or
     ' Nothing when no layer does.
-    For Each lyr2 In fr
+    For Each lyr2 In arrLayerItems
       hyb = lyr2.LayerCompositeTemplates
       ' Keys are the composite templates present on this layer. Each value is the StringCollection
       ' of that composite's suffixed child names.
@@ -1685,9 +1683,9 @@ Partial Public Class StepInfo
             'get the child template names for the aggregate template that is on this layer
             strcol3 = CType(hyb(cc), System.Collections.Specialized.StringCollection)
             Dim sFullName As String
-            Dim astrcol As System.Collections.Specialized.StringEnumerator = strcol3.GetEnumerator
-            While astrcol.MoveNext
-              sFullName = astrcol.Current
+            Dim pEnum As System.Collections.Specialized.StringEnumerator = strcol3.GetEnumerator
+            While pEnum.MoveNext
+              sFullName = pEnum.Current
               If sFullName.ToLower.CompareTo(sFinalTemplate.ToLower) = 0 Then
                 'success!
                 Return lyr2 'layer having the goods
@@ -1732,10 +1730,10 @@ Partial Public Class StepInfo
 
       If bUsingEditTemplates Then
         sBuf.Append(My.Resources.sStepInfoEditTemplate + " " + ControlChars.NewLine)
-        Dim sTemplateStr01 As String
-        sTemplateStr01 = mTemplateItem.ToStringInternal
-        If sTemplateStr01.Length > 0 Then
-          sBuf.Append(sTemplateStr01 + ControlChars.NewLine)
+        Dim sTemplateInfo As String
+        sTemplateInfo = mTemplateItem.ToStringInternal
+        If sTemplateInfo.Length > 0 Then
+          sBuf.Append(sTemplateInfo + ControlChars.NewLine)
         End If
       Else
         sBuf.Append(My.Resources.sStepInfoEditTask + " " + msEditTask + ControlChars.NewLine)
