@@ -97,20 +97,20 @@ Partial Public Class StepTemplateInfo
 #Region "IStepInfoComponentWorkflow Members"
 
 	Public Sub CopyStepInfo(ByVal pStepInfoSource As IStepInfoComponentWorkflow) Implements IStepInfoComponentWorkflow.CopyStepInfo
-		Dim pTemp As StepTemplateInfo
+		Dim pSource As StepTemplateInfo
 		' The source must be a StepTemplateInfo or Nothing; another implementation fails this
 		' cast. Nothing resets every field to its default.
-		pTemp = CType(pStepInfoSource, StepTemplateInfo)
+		pSource = CType(pStepInfoSource, StepTemplateInfo)
 
-		If Not pTemp Is Nothing Then
-			msDataFrameName = pTemp.DataFrameName
-			msLayerName = pTemp.LayerName
-			msTemplateName = pTemp.TemplateName
-			mbIsComposite = pTemp.IsComposite
+		If Not pSource Is Nothing Then
+			msDataFrameName = pSource.DataFrameName
+			msLayerName = pSource.LayerName
+			msTemplateName = pSource.TemplateName
+			mbIsComposite = pSource.IsComposite
 
 			' This copies into this object's own tool instead of taking the source's tool
 			' instance.
-			mConstructionTool.CopyStepInfo(pTemp.ConstructionTool)
+			mConstructionTool.CopyStepInfo(pSource.ConstructionTool)
 		Else
 			Init()
 		End If
@@ -118,10 +118,10 @@ Partial Public Class StepTemplateInfo
 
 	Public Sub PopulateFromWorkflowXmlNode(ByVal pNode As System.Xml.XmlNode) Implements IStepInfoComponentWorkflow.PopulateFromWorkflowXmlNode
 		'Node is template
-		Dim sTemp As String
+		Dim sText As String
 		Dim sa() As String
 
-		sTemp = pNode.InnerText
+		sText = pNode.InnerText
 		Dim sepstring As String
 		sepstring = ";"
 
@@ -129,8 +129,8 @@ Partial Public Class StepTemplateInfo
 		' empty default.
 		Init()
 		'valid template string
-		If sTemp.Contains(sepstring) Then
-			sa = sTemp.Split(sepstring.ToCharArray())
+		If sText.Contains(sepstring) Then
+			sa = sText.Split(sepstring.ToCharArray())
 
 			' Example: "Layers;Roads;Main;abc" gives frame "Layers", layer "Roads", template
 			' "Main" and tool "abc". A name containing ";" changes the count, so the whole entry
