@@ -166,23 +166,23 @@ Public Class ValidationItemCollection
 
     Public Function ErrorCount() As Integer
         Dim pItem As ValidationItem
-        Dim pCount As Integer = 0
+        Dim iCount As Integer = 0
         For Each pItem In List
             If pItem.IsError Then
-                pCount = pCount + 1
+                iCount = iCount + 1
             End If
         Next pItem
-        Return pCount
+        Return iCount
     End Function
     Public Function WarningCount() As Integer
         Dim pItem As ValidationItem
-        Dim pCount As Integer = 0
+        Dim iCount As Integer = 0
         For Each pItem In List
             If pItem.IsWarning Then
-                pCount = pCount + 1
+                iCount = iCount + 1
             End If
         Next pItem
-        Return pCount
+        Return iCount
     End Function
 
     ''' <summary>
