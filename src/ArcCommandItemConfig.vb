@@ -278,7 +278,7 @@ Public Class ArcCommandItemConfig
 
             ' Default values are omitted. On reading, Init restores them: None, and "" for the two
             ' text fields.
-            If mParamDlgStyle <> 0 Then
+            If mParamDlgStyle <> enumParameterDialogEditStyle.None Then
                 buf.Append(sIndent & StepInfoGlobal.sTab & "<paramDlgStyle>" & CInt(mParamDlgStyle) & "</paramDlgStyle>" & vbNewLine)
             End If
 
@@ -364,7 +364,7 @@ Public Class ArcCommandItemConfig
 
                     ' Progids are compared without regard to letter case.
                     If sValue.ToLower.CompareTo(msProgId.ToLower) = 0 Then
-                        pThisCmdItemConfig = CType(pTmpCmdItem, ArcCommandItemConfig)
+                        pThisCmdItemConfig = pTmpCmdItem
                         Exit For
                     End If
                 Next pTmpCmdItem
@@ -444,25 +444,25 @@ Public Class ArcCommandItemConfigComparer
                 Else
                     ' A progid without a "." has an empty prefix and is compared as a whole.
                     Dim iXPos As Integer = x.msProgId.LastIndexOf(".".ToCharArray())
-                    Dim sXOnly, sYOnly As String
-                    Dim sXVersion As String = x.msProgId.Substring(0, Math.Max(iXPos, 0))
-                    Dim sYVersion As String
+                    Dim sXSuffix, sYSuffix As String
+                    Dim sXPrefix As String = x.msProgId.Substring(0, Math.Max(iXPos, 0))
+                    Dim sYPrefix As String
                     Dim iYPos As Integer
 
-                    sXOnly = x.msProgId.Substring(iXPos + 1)
+                    sXSuffix = x.msProgId.Substring(iXPos + 1)
                     iYPos = y.msProgId.LastIndexOf(".".ToCharArray())
 
-                    sYVersion = y.msProgId.Substring(0, Math.Max(iYPos, 0))
-                    sYOnly = y.msProgId.Substring(iYPos + 1)
+                    sYPrefix = y.msProgId.Substring(0, Math.Max(iYPos, 0))
+                    sYSuffix = y.msProgId.Substring(iYPos + 1)
 
                     ' For example, "A.Cmd.2" sorts before "A.Cmd.10" because 2 < 10, whereas a
                     ' string comparison would put "10" first.
-                    If sXVersion.ToLower.CompareTo(sYVersion.ToLower) = 0 Then
+                    If sXPrefix.ToLower.CompareTo(sYPrefix.ToLower) = 0 Then
                         ' If either suffix is not a number, for example "A.x" and "A.y", this
                         ' falls back to a string comparison.
                         Try
-                            Dim iX As Integer = Convert.ToInt32(sXOnly)
-                            Dim iY As Integer = Convert.ToInt32(sYOnly)
+                            Dim iX As Integer = Convert.ToInt32(sXSuffix)
+                            Dim iY As Integer = Convert.ToInt32(sYSuffix)
                             If iX < iY Then
                                 Return -1
                             ElseIf iX > iY Then
