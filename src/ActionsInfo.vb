@@ -182,7 +182,7 @@ Partial Public Class ConstructionToolItem
         msConstructionTool = sToolGuid
         Try
 
-            Dim sTemp As String = ""
+            Dim sToolName As String = ""
             Dim bGuidFound As Boolean
             Dim pCategoryConfig As Esri.Apf.Apps.TaskAssistantSDK.ConstructionToolCategoryConfig
             Dim pAllCategories As System.Collections.IList
@@ -196,7 +196,7 @@ Partial Public Class ConstructionToolItem
                 Dim pCmdConfig As Esri.Apf.Apps.TaskAssistantSDK.ConstructionToolItemConfig
                 For Each pCmdConfig In pCommands
                     If pCmdConfig.msGuid.ToLower.CompareTo(sToolGuid.ToLower) = 0 Then
-                        sTemp = pCmdConfig.msCaption
+                        sToolName = pCmdConfig.msCaption
                         bGuidFound = True
                         Exit For
                     End If
@@ -205,9 +205,9 @@ Partial Public Class ConstructionToolItem
             Next
             pCategoryConfig = Nothing
             If bGuidFound = False Then
-                sTemp = sToolGuid
+                sToolName = sToolGuid
             End If
-            msConstructionToolName = sTemp
+            msConstructionToolName = sToolName
         Catch ex As Exception
             ' generally we expect that the configuration file was found and that the 
             ' tool names configuration XML can be loaded. If the tool GUID isn't found
@@ -349,7 +349,6 @@ Public Class ConstructionToolItemConfig
         If Me.msParams Is Nothing Then Me.msParams = String.Empty
         ' When bForWorkflow is set, nothing is appended to sBuf.
         If bForWorkflow = True Then
-            Dim sCommandItemConfig As String = msProgId & ";" & msCategory & ";" & msCaption
             Return
         End If
         ' The fragment is built in its own buffer and parsed before it is appended. If parsing
