@@ -198,9 +198,9 @@ Public Class LayerItemConfig
                     ' "A;B;" splits to A, B and an empty piece, so the loop stops at Length - 2.
                     ' Text with no ';' adds nothing.
                     If sTemplates.Contains(";") Then
-                        Dim chilTemplates() As String = sTemplates.Split(";".ToCharArray)
-                        For i As Integer = 0 To chilTemplates.Length - 2
-                            AddCompositeTemplate(chilTemplates(i), cTemplate)
+                        Dim childTemplates() As String = sTemplates.Split(";".ToCharArray)
+                        For i As Integer = 0 To childTemplates.Length - 2
+                            AddCompositeTemplate(childTemplates(i), cTemplate)
                         Next
                     End If
                 End If
@@ -210,7 +210,7 @@ Public Class LayerItemConfig
     End Sub
 
     Public Sub WriteToConfigXMLString(ByVal sBuf As System.Text.StringBuilder, ByVal sIndent As String) Implements IStepInfoConfig.WriteToConfigXMLString
-        Dim sIndentBuf As New System.Text.StringBuilder
+        Dim sLayerBuf As New System.Text.StringBuilder
         Dim xtsSettings As New XmlDocument
         Dim itm As TemplateItemConfig, ist As Integer, i As Integer, sTemplateNames As String, itmCTemplate As CompositeTemplateItemConfig
 
@@ -218,21 +218,21 @@ Public Class LayerItemConfig
             ' The layer is built in a separate buffer and parsed with LoadXml before being
             ' appended, so sBuf only receives well-formed XML. On any exception the whole layer is
             ' left out and sBuf is unchanged.
-            sIndentBuf.Append(sIndent & "<layer>" & Chr(13) & Chr(10))
-            sIndentBuf.Append(sIndent & sIndent & "<layername><![CDATA[" & msName & "]]></layername>" & Chr(13) & Chr(10))
-            sIndentBuf.Append(sIndent & sIndent & "<layertype><![CDATA[" & msType & "]]></layertype>" & Chr(13) & Chr(10)) ' possible values: featurelayer, rastercatalog
+            sLayerBuf.Append(sIndent & "<layer>" & vbCrLf)
+            sLayerBuf.Append(sIndent & sIndent & "<layername><![CDATA[" & msName & "]]></layername>" & vbCrLf)
+            sLayerBuf.Append(sIndent & sIndent & "<layertype><![CDATA[" & msType & "]]></layertype>" & vbCrLf) ' possible values: featurelayer, rastercatalog
             If msShapeType.Length > 0 Then
-                sIndentBuf.Append(sIndent & sIndent & "<shapetype><![CDATA[" & msShapeType & "]]></shapetype>" & Chr(13) & Chr(10)) ' possible values: point, polygon, line, rectangle, square, raster
+                sLayerBuf.Append(sIndent & sIndent & "<shapetype><![CDATA[" & msShapeType & "]]></shapetype>" & vbCrLf) ' possible values: point, polygon, line, rectangle, square, raster
             End If
 
             For ist = 0 To Me.List.Count - 1
-                sIndentBuf.Append(sIndent & StepInfoGlobal.sTab & "<layersubtype><![CDATA[" & Me.List.Item(ist).ToString & "]]></layersubtype>" & Chr(13) & Chr(10))
+                sLayerBuf.Append(sIndent & StepInfoGlobal.sTab & "<layersubtype><![CDATA[" & Me.List.Item(ist).ToString & "]]></layersubtype>" & vbCrLf)
             Next
 
             'fill xml buffer with templates
             For i = 0 To mTemplates.Count - 1
                 itm = DirectCast(mTemplates.Item(i), TemplateItemConfig)
-                itm.WriteToConfigXMLString(sIndentBuf, sIndent & StepInfoGlobal.sTab)
+                itm.WriteToConfigXMLString(sLayerBuf, sIndent & StepInfoGlobal.sTab)
             Next
 
             'fill xml buffer with composite templates
@@ -245,25 +245,25 @@ Public Class LayerItemConfig
                     ' PopulateFromConfigXmlNode relies on.
                     sTemplateNames &= sTemplateName & ";"
                 Next
-                sIndentBuf.Append(sIndent & StepInfoGlobal.sTab & "<layercompositetemplate>" & Chr(13) & Chr(10))
-                sIndentBuf.Append(sIndent & sIndent & StepInfoGlobal.sTab & "<children><![CDATA[" & sTemplateNames & "]]></children>" & Chr(13) & Chr(10))
-                itmCTemplate.WriteToConfigXMLString(sIndentBuf, sIndent & sIndent & StepInfoGlobal.sTab)
-                sIndentBuf.Append(sIndent & StepInfoGlobal.sTab & "</layercompositetemplate>" & Chr(13) & Chr(10))
+                sLayerBuf.Append(sIndent & StepInfoGlobal.sTab & "<layercompositetemplate>" & vbCrLf)
+                sLayerBuf.Append(sIndent & sIndent & StepInfoGlobal.sTab & "<children><![CDATA[" & sTemplateNames & "]]></children>" & vbCrLf)
+                itmCTemplate.WriteToConfigXMLString(sLayerBuf, sIndent & sIndent & StepInfoGlobal.sTab)
+                sLayerBuf.Append(sIndent & StepInfoGlobal.sTab & "</layercompositetemplate>" & vbCrLf)
             Next
 
-            sIndentBuf.Append(sIndent & "</layer>" & Chr(13) & Chr(10))
+            sLayerBuf.Append(sIndent & "</layer>" & vbCrLf)
 
             'check to see that config is valid
-            xtsSettings.LoadXml(sIndentBuf.ToString)
+            xtsSettings.LoadXml(sLayerBuf.ToString)
 
             'if no exceptions thrown, add buffer to main xml
-            sBuf.Append(sIndentBuf.ToString)
+            sBuf.Append(sLayerBuf.ToString)
 
         Catch ex As Exception
             ' if invalid settings, skip settings but move forward
         Finally
             xtsSettings = Nothing
-            sIndentBuf = Nothing
+            sLayerBuf = Nothing
         End Try
 
     End Sub
