@@ -14,7 +14,7 @@ Public Class DataFrameConfig
     ''' This Hashtable compares keys case-sensitively, so Contains and GetLayer need the exact
     ''' layer name.
     ''' </summary>
-    Private mHashTable As Hashtable
+    Private mLayerNames As Hashtable
     ''' <summary>
     ''' HybridDictionary keeps insertion order only while it is small. Once it grows it switches
     ''' to a hash table, so CompositeTemplates and the written XML may list templates in a
@@ -24,11 +24,11 @@ Public Class DataFrameConfig
 
     Public Sub New(ByVal sDataFrameName As String)
         msName = sDataFrameName
-        mHashTable = New Hashtable
+        mLayerNames = New Hashtable
     End Sub
 
     Public Sub New(ByVal xmlConfig As XmlNode)
-        mHashTable = New Hashtable
+        mLayerNames = New Hashtable
         PopulateFromConfigXmlNode(xmlConfig)
     End Sub
 
@@ -44,7 +44,7 @@ Public Class DataFrameConfig
     ''' </summary>
     Public Sub Add(ByVal Layer As LayerItemConfig)
         If Not Contains(Layer.LayerName) Then
-            mHashTable.Add(Layer.LayerName, Layer.LayerName)
+            mLayerNames.Add(Layer.LayerName, Layer.LayerName)
             List.Add(Layer)
         End If
     End Sub
@@ -54,7 +54,7 @@ Public Class DataFrameConfig
     ''' </summary>
     Public Sub Remove(ByVal sLayerName As String)
         If Not Contains(sLayerName) Then Return
-        mHashTable.Remove(sLayerName)
+        mLayerNames.Remove(sLayerName)
         Dim pLayer As LayerItemConfig = Nothing
         For Each pLayer In List
             If pLayer.LayerName.CompareTo(sLayerName) = 0 Then
@@ -75,7 +75,7 @@ Public Class DataFrameConfig
     End Function
 
     Public Function Contains(ByVal sLayerName As String) As Boolean
-        Return mHashTable.Contains(sLayerName)
+        Return mLayerNames.Contains(sLayerName)
     End Function
 
     Public Function GetLayer(ByVal sLayerName As String) As LayerItemConfig
