@@ -258,8 +258,8 @@ Imports Esri.Apf.Apps.TaskAssistantSDK.Common
     If bForWorkflow Then
       ' Writes "toolbox;name", the ';' form that the single-string constructor splits back into
       ' toolbox and name. The name sits in CDATA and is not stripped of brackets.
-      Dim sName As String = StripBrackets(msToolbox) & ";" & msName
-      sBuf.Append(sIndent & "<arcmapgpitem><![CDATA[" & sName & "]]></arcmapgpitem>" & vbCrLf)
+      Dim sToolboxWithName As String = StripBrackets(msToolbox) & ";" & msName
+      sBuf.Append(sIndent & "<arcmapgpitem><![CDATA[" & sToolboxWithName & "]]></arcmapgpitem>" & vbCrLf)
     Else
       Dim sbGPInfo As New StringBuilder
       Dim xmlDoc As New XmlDocument
