@@ -89,14 +89,14 @@ Public Class SnapAgentCategoryConfig
     Public Sub PopulateFromConfigXmlNode(ByVal pNode As System.Xml.XmlNode) Implements IStepInfoConfig.PopulateFromConfigXmlNode
         Dim pChildNodes As Xml.XmlNodeList
         Dim pChildNode As Xml.XmlNode
-        Dim sValue As String
+        Dim sName As String
 
         ' Only element children with text are read. Whitespace-only text passes this filter and is
         ' trimmed to an empty string below.
         pChildNodes = pNode.SelectNodes("*[text()!='']")
         For Each pChildNode In pChildNodes
-            sValue = pChildNode.Name
-            Select Case sValue
+            sName = pChildNode.Name
+            Select Case sName
                 Case "category"
                     ' The last category element wins, and unlike the constructor, "&" is not
                     ' removed from it.
