@@ -151,17 +151,17 @@ Public Class StyleManager
 
             'If the user doesn't have a styles file in their profile folder then check if the user has a TAM v1.3 style file somewhere
             '(also look in the TAM v1.2 and TAM v2.0 folders just in case)
-            For Each asPreviousTamStyleFolder As String In TAMCommon.PreviousTAMs_CurrentUserStylePath
+            For Each sPreviousTamStyleFolder As String In TAMCommon.PreviousTAMs_CurrentUserStylePath
                 ' Each earlier folder has its own Try, so a folder that fails to copy just moves
                 ' the search on. Only the first custom file found is copied.
                 Try
-                    Dim asCustomStylesFile As String = asPreviousTamStyleFolder & "\" & sCustomStyleFile
-                    If System.IO.File.Exists(asCustomStylesFile) Then
+                    Dim sCustomStylesFile As String = sPreviousTamStyleFolder & "\" & sCustomStyleFile
+                    If System.IO.File.Exists(sCustomStylesFile) Then
                         If System.IO.Directory.Exists(TAMCommon.CurrentUserStylePath) = False Then
                             System.IO.Directory.CreateDirectory(TAMCommon.CurrentUserStylePath)
 
                         End If
-                        System.IO.File.Copy(asCustomStylesFile, CustomStyleFile)
+                        System.IO.File.Copy(sCustomStylesFile, CustomStyleFile)
                         Exit For
                     End If
                 Catch ex As Exception
