@@ -250,9 +250,9 @@ Public Class StyleManager
     End Function
 
     Private Sub ReadStylesInternal(ByVal sStyleFolder As String, ByVal bAppend As Boolean, ByVal bDisplayMsg As Boolean)
-        Dim dInfoStyle As StepInfoStyle
+        Dim pInfoStyle As StepInfoStyle
         Dim fsStyles As System.IO.FileStream
-        Dim cDuplicates As Boolean
+        Dim bDuplicates As Boolean
         Dim colStyleList As IList
 
         If System.IO.Directory.Exists(sStyleFolder) = False Then
@@ -277,7 +277,7 @@ Public Class StyleManager
         ' if a current style is read from file, if there is an existing style  with the same style name, 
         ' skip the current style and save the duplicate style name and continue
         ' there is a message existing at the end of the loop 
-        cDuplicates = False
+        bDuplicates = False
 
         Dim fiFile As System.IO.FileInfo
         For Each fiFile In diStyleFolder.GetFiles("*." & TaskManagerStyleExt)
@@ -287,15 +287,15 @@ Public Class StyleManager
             Try
                 colStyleList = ReadWriteStepInfoStyle.ReadStylesFromStream(fsStyles)
 
-                For Each dInfoStyle In colStyleList
+                For Each pInfoStyle In colStyleList
                     ' The first style loaded under a name is kept. Later duplicates are dropped
                     ' without being recorded.
-                    If StyleExists(dInfoStyle.Name) Then
+                    If StyleExists(pInfoStyle.Name) Then
                         ' a style with the same name exists
-                        cDuplicates = True
+                        bDuplicates = True
                     Else
-                        dInfoStyle.SetFileName(fiFile.FullName)
-                        Add(dInfoStyle)
+                        pInfoStyle.SetFileName(fiFile.FullName)
+                        Add(pInfoStyle)
                     End If
 
                 Next
@@ -307,7 +307,7 @@ Public Class StyleManager
         Next fiFile
 
         ' if there are duplicate style name, display a messagebox
-        If cDuplicates And bDisplayMsg Then
+        If bDuplicates And bDisplayMsg Then
             MsgBox(My.Resources.sStyleLoadError, MsgBoxStyle.Information, My.Resources.sStyleLoadErrorCaption)
         End If
     End Sub
@@ -341,7 +341,7 @@ Public Class StyleManager
 	''' duplicate when bShowMsg is set.
 	''' </summary>
 	Public Function ReadStyleFile(ByVal sFileName As String, ByVal bOverwrite As Boolean, ByVal bShowMsg As Boolean) As Boolean
-		Dim dInfoStyle As StepInfoStyle
+		Dim pInfoStyle As StepInfoStyle
 		Dim colStyleList As IList
 
 		If IO.File.Exists(sFileName) = False Then
@@ -356,11 +356,11 @@ Public Class StyleManager
 				Me.Log("Exception reading >>'" & sFileName & "'<<. May not be a style file")	' DO NOT LOCALIZE
 				Return False
 			End If
-            For Each dInfoStyle In colStyleList
-                dInfoStyle.SetFileName(sFileName)
+            For Each pInfoStyle In colStyleList
+                pInfoStyle.SetFileName(sFileName)
                 Dim bCanAdd As Boolean = True
                 If bOverwrite = False Then
-                    If StyleExists(dInfoStyle.Name) Then
+                    If StyleExists(pInfoStyle.Name) Then
                         bCanAdd = False
                         If bShowMsg Then
                             MsgBox(My.Resources.sStyleLoadNameError & vbCrLf & vbCrLf & My.Resources.sStyleLoadingError, _
@@ -371,7 +371,7 @@ Public Class StyleManager
                     End If
                 End If
                 If bCanAdd Then
-                    Add(dInfoStyle, True)
+                    Add(pInfoStyle, True)
                 End If
             Next
 
