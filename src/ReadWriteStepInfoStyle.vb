@@ -46,9 +46,7 @@ Public Class ReadWriteStepInfoStyle
             bIsReservedStyle = StyleManager.IsReservedStyleName(sStyleName)
         End If
 
-        Dim newStyle As New StepInfoStyle(sStyleName, bIsReservedStyle)
-
-        Return newStyle
+        Return New StepInfoStyle(sStyleName, bIsReservedStyle)
     End Function
 
     ''' <summary>
@@ -376,8 +374,7 @@ Public Class ReadWriteStepInfoStyle
     ''' <remarks>To keep the style as reserved, the style name cannot be changed from the original, supplied
     ''' reserved style name</remarks>
     Public Overloads Shared Function SaveCustomStylesToFile(ByVal pStyles As StepInfoStyleList) As Boolean
-        Dim sTargetFile As String = StyleManager.CustomStyleFile
-        Return SaveCustomStylesToFile(pStyles, sTargetFile)
+        Return SaveCustomStylesToFile(pStyles, StyleManager.CustomStyleFile)
     End Function
 
     ''' <summary>
