@@ -109,14 +109,14 @@ Public Class ReadWriteStepInfoStyle
         Dim dirinfo As New DirectoryInfo(sStyleFolder)
         Dim arrFileInfo() As FileInfo = dirinfo.GetFiles("*.*")
         For Each fileInfo As FileInfo In arrFileInfo
-            Dim bIsOldStyleFile As Boolean = False
+            Dim bIsStyleFile As Boolean = False
             If fileInfo.Extension.CompareTo("." & StyleManager.TaskManagerStyleExt) = 0 Then
-                bIsOldStyleFile = True
+                bIsStyleFile = True
             ElseIf fileInfo.Extension.CompareTo(".xml") = 0 Then
-                bIsOldStyleFile = IsOldStyleFile(fileInfo.FullName)
+                bIsStyleFile = IsOldStyleFile(fileInfo.FullName)
             End If
 
-            If bIsOldStyleFile Then
+            If bIsStyleFile Then
                 Dim FileStyles As IList = ReadStylesFromFile(fileInfo.FullName)
                 If FileStyles IsNot Nothing Then
                     For Each tmpStyle As StepInfoStyle In FileStyles
@@ -309,10 +309,10 @@ Public Class ReadWriteStepInfoStyle
                     mgrStyleList = New StepInfoStyleList
                 End If
 
-                Dim style2 As StepInfoStyle
-                For Each style2 In mgrStyleList
-                    If style2.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
-                        mgrStyleList.Remove(style2)
+                Dim pStoredStyle As StepInfoStyle
+                For Each pStoredStyle In mgrStyleList
+                    If pStoredStyle.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
+                        mgrStyleList.Remove(pStoredStyle)
                         Exit For
                     End If
                 Next
@@ -497,10 +497,10 @@ Public Class ReadWriteStepInfoStyle
                     mgrStyleList = New StepInfoStyleList
                 End If
 
-                Dim style2 As StepInfoStyle
-                For Each style2 In mgrStyleList
-                    If style2.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
-                        mgrStyleList.Remove(style2)
+                Dim pStoredStyle As StepInfoStyle
+                For Each pStoredStyle In mgrStyleList
+                    If pStoredStyle.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
+                        mgrStyleList.Remove(pStoredStyle)
                         Exit For
                     End If
                 Next
