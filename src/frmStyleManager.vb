@@ -257,7 +257,7 @@ Public Class frmStyleManager
         ' avoid resetting style when changes where detected in reserved style name where
         ' the user wanted to modify the reserved style using the style manager.
         If Me.Visible Then
-            Dim pStyle As StepInfoStyle = mpResetStyles.DoStyleReset(e.StepInfoStyle)
+            mpResetStyles.DoStyleReset(e.StepInfoStyle)
         End If
     End Sub
 
