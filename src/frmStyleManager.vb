@@ -471,16 +471,16 @@ Public Class frmStyleManager
         End If
 
         'get the style list and show the menu to let the user select which styles to load first
-        Dim sStyleList As System.Collections.IList = ReadWriteStepInfoStyle.ReadStylesFromFile(sStyleFile)
+        Dim pStyleList As System.Collections.IList = ReadWriteStepInfoStyle.ReadStylesFromFile(sStyleFile)
 
         'now show the form which will allow the user to select what to import
         Dim sStmt As String = ""
         ' Nothing means the file could not be read; an empty list means it held no styles. Both
         ' are reported separately.
-        If sStyleList Is Nothing Then
+        If pStyleList Is Nothing Then
             sStmt = String.Format(sNodeStyleFileOpenError, _
                                   sStyleFile)
-        ElseIf sStyleList.Count = 0 Then
+        ElseIf pStyleList.Count = 0 Then
             sStmt = String.Format(sNodeStyleFileOpenError2, _
                                   sStyleFile)
         Else
@@ -488,7 +488,7 @@ Public Class frmStyleManager
             ' do not show if all are NETGAS style file
             Dim bNetGASStyleFound As Boolean = False
             Dim pStyle As StepInfoStyle
-            For Each pStyle In sStyleList
+            For Each pStyle In pStyleList
                 If Not pStyle.Reserved Then bNetGASStyleFound = True
             Next pStyle
 
@@ -505,7 +505,7 @@ Public Class frmStyleManager
         End If
 
         'call the form to display styles and get user input
-        Dim pForm As New frmImportExportStyles(sStyleList)
+        Dim pForm As New frmImportExportStyles(pStyleList)
         pForm.ShowDialog()
         ' Its selection stays readable once the closed form is disposed.
         pForm.Dispose()
