@@ -258,9 +258,9 @@ Public Class StepInfoStyleItemEditorDlg
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
-        Dim sStyleInfo As StepInfoStyle, sCurStyleName As String
+        Dim pStyleInfo As StepInfoStyle, sCurStyleName As String
 
-        sStyleInfo = PropertyGrid1.SelectedObject
+        pStyleInfo = PropertyGrid1.SelectedObject
         ' The combo text is the name as it was before the current edits, until RefreshCombo runs.
         ' Comparing it with the grid's Name detects a rename.
         sCurStyleName = cmbStyleList.Text
@@ -270,7 +270,7 @@ Public Class StepInfoStyleItemEditorDlg
         'Cannot save with the name 'New Style' either for an existing new
         'style, a layout style, or, the default style
         '********************************************************************
-        If (sStyleInfo.Name.ToLower.CompareTo("new style") = 0) Then
+        If (pStyleInfo.Name.ToLower.CompareTo("new style") = 0) Then
             MsgBox(My.Resources.Resources.sStyleName, MsgBoxStyle.Information, My.Resources.Resources.sNewStyleCaption)
             Exit Sub
         End If
@@ -278,11 +278,11 @@ Public Class StepInfoStyleItemEditorDlg
         ' A reserved style may be saved only under its own name (case ignored), and no other style
         ' may take a reserved name.
         If (StyleManager.IsReservedStyleName(sCurStyleName)) Then
-            If (sCurStyleName.ToLower.CompareTo(sStyleInfo.Name.ToLower) <> 0) Then
+            If (sCurStyleName.ToLower.CompareTo(pStyleInfo.Name.ToLower) <> 0) Then
                 MsgBox(My.Resources.Resources.sReservedStyle & vbNewLine & vbNewLine & My.Resources.Resources.sStyleNameChangeError, MsgBoxStyle.Information, My.Resources.Resources.sSaveStyleCaption)
                 Exit Sub
             End If
-        ElseIf (StyleManager.IsReservedStyleName(sStyleInfo.Name)) Then
+        ElseIf (StyleManager.IsReservedStyleName(pStyleInfo.Name)) Then
             MsgBox(My.Resources.Resources.sReservedStyleName & vbNewLine & vbNewLine & My.Resources.Resources.sStyleNameChangeError2, MsgBoxStyle.Information, My.Resources.Resources.sSaveStyleCaption)
             Exit Sub
         End If
@@ -303,34 +303,34 @@ Public Class StepInfoStyleItemEditorDlg
     Private Sub btnNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNew.Click
         ' This name is the one Save refuses. IsDirty makes Reset available on selection, and Reset
         ' removes a style with no file name.
-        Dim sle As New StepInfoStyle("New Style")
-        sle.IsDirty = True
-        mpLocalManager.Add(sle)
+        Dim pNewStyle As New StepInfoStyle("New Style")
+        pNewStyle.IsDirty = True
+        mpLocalManager.Add(pNewStyle)
 
         Log("btnNew_Click")
     End Sub
 
     Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDelete.Click
-        Dim sMsg As String, sStyleInfo As StepInfoStyle
+        Dim sMsg As String, pStyleInfo As StepInfoStyle
 
         '********************************************************************
         'The only style that we can delete is a custom style from this style 
         'folder
         '********************************************************************
-        sStyleInfo = PropertyGrid1.SelectedObject
+        pStyleInfo = PropertyGrid1.SelectedObject
         ' Deletion is blocked by reserved name, not by the Reserved flag.
-        If (StyleManager.IsReservedStyleName(sStyleInfo.Name)) Then
-            sMsg = String.Format(My.Resources.Resources.sDeleteStyleReservedError, sStyleInfo.Name)
+        If (StyleManager.IsReservedStyleName(pStyleInfo.Name)) Then
+            sMsg = String.Format(My.Resources.Resources.sDeleteStyleReservedError, pStyleInfo.Name)
             MsgBox(sMsg, MsgBoxStyle.Information, My.Resources.Resources.sDeleteStyleCaption)
             Exit Sub
         End If
-        sMsg = String.Format(My.Resources.Resources.sDeleteStyle, sStyleInfo.Name)
+        sMsg = String.Format(My.Resources.Resources.sDeleteStyle, pStyleInfo.Name)
         If (MsgBox(sMsg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, My.Resources.Resources.sDeleteStyleCaption) = MsgBoxResult.No) Then Exit Sub
 
         ' The file entry is removed even when the manager no longer holds the style.
-        ReadWriteStepInfoStyle.RemoveStyleFromFile(sStyleInfo)
-        If (mpLocalManager.StyleExists(sStyleInfo.Name)) Then
-            mpLocalManager.Remove(sStyleInfo)
+        ReadWriteStepInfoStyle.RemoveStyleFromFile(pStyleInfo)
+        If (mpLocalManager.StyleExists(pStyleInfo.Name)) Then
+            mpLocalManager.Remove(pStyleInfo)
         End If
 
         PropertyGrid1.Refresh()
