@@ -158,7 +158,7 @@ Public Class StepInfoStyleItemEditorDlg
     'Handle all the button events
     '********************************************************************
     Private Sub btnFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFolder.Click
-        Dim sFilename As String, bHasDefaultExists As Boolean, pList As IList
+        Dim sFilename As String, bHasOpenError As Boolean, pList As IList
         Dim pImportStyles As frmImportExportStyles, bDupeError As Boolean
         Dim pStyle As StepInfoStyle
         Dim pCommonDlgSupport As Esri.Apf.Windows.CommonDlgSupport
@@ -181,14 +181,14 @@ Public Class StepInfoStyleItemEditorDlg
         pList = ReadWriteStepInfoStyle.ReadStylesFromFile(sFilename)
         ' Set for any of three rejections: the file could not be read (Nothing), it holds no
         ' styles, or all of its styles are reserved.
-        bHasDefaultExists = False
+        bHasOpenError = False
         Dim sMsg As String = ""
         If pList Is Nothing Then
-            bHasDefaultExists = True
+            bHasOpenError = True
             sMsg = String.Format(My.Resources.Resources.sNodeStyleFileOpenError, sFilename)
         Else
             If (pList.Count = 0) Then
-                bHasDefaultExists = True
+                bHasOpenError = True
                 sMsg = String.Format(My.Resources.Resources.sNodeStyleFileOpenError2, sFilename)
             Else
                 Dim bHasNonReservedStyle As Boolean
@@ -198,11 +198,11 @@ Public Class StepInfoStyleItemEditorDlg
                 Next
                 If (Not bHasNonReservedStyle) Then
                     sMsg = String.Format(My.Resources.Resources.sNodeStyleFileOpenError3, sFilename)
-                    bHasDefaultExists = True
+                    bHasOpenError = True
                 End If
             End If
         End If
-        If (bHasDefaultExists) Then
+        If (bHasOpenError) Then
             MsgBox(sMsg, MsgBoxStyle.Exclamation, My.Resources.Resources.sNodeStyleFileOpenErrorCaption)
             Exit Sub
         End If
@@ -241,7 +241,7 @@ Public Class StepInfoStyleItemEditorDlg
         If (bDupeError) Then MsgBox(My.Resources.Resources.sStyleLoadError, MsgBoxStyle.Information, My.Resources.Resources.sExportStylesCaption)
     End Sub
 
-    Private Sub StepInfoStyleItemEditDlg_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub StepInfoStyleItemEditorDlg_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         '********************************************************************
         'Need to save the contents here... You'd hope that it is just explicitly
         'saved by the user clicking on the save button. But, if you don't save
