@@ -239,7 +239,7 @@ Public Class TargetLayerEditor
             ' Cleared so that a drop-down ending with no working item yields Nothing.
             pCurValue = Nothing
             ControlInvoked = True
-            oEditorService.DropDownControl(CType(pCtl, System.Windows.Forms.Control))
+            oEditorService.DropDownControl(pCtl)
             If pCtl.SelectedTargetLayer IsNot Nothing Then
                 ' Cloned so the property gets its own instance, separate from the control's
                 ' working object.
