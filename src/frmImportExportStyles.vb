@@ -63,7 +63,7 @@ Public Class frmImportExportStyles
         Return mSelStyles
     End Function
 
-    Private Sub frmExportStyles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmImportExportStyles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Load Style properties on form
         LoadStyles()
 
