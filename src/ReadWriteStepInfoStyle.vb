@@ -46,9 +46,7 @@ Public Class ReadWriteStepInfoStyle
             bIsReservedStyle = StyleManager.IsReservedStyleName(sStyleName)
         End If
 
-        Dim newStyle As New StepInfoStyle(sStyleName, bIsReservedStyle)
-
-        Return newStyle
+        Return New StepInfoStyle(sStyleName, bIsReservedStyle)
     End Function
 
     ''' <summary>
@@ -111,14 +109,14 @@ Public Class ReadWriteStepInfoStyle
         Dim dirinfo As New DirectoryInfo(sStyleFolder)
         Dim arrFileInfo() As FileInfo = dirinfo.GetFiles("*.*")
         For Each fileInfo As FileInfo In arrFileInfo
-            Dim bIsOldStyleFile As Boolean = False
+            Dim bIsStyleFile As Boolean = False
             If fileInfo.Extension.CompareTo("." & StyleManager.TaskManagerStyleExt) = 0 Then
-                bIsOldStyleFile = True
+                bIsStyleFile = True
             ElseIf fileInfo.Extension.CompareTo(".xml") = 0 Then
-                bIsOldStyleFile = IsOldStyleFile(fileInfo.FullName)
+                bIsStyleFile = IsOldStyleFile(fileInfo.FullName)
             End If
 
-            If bIsOldStyleFile Then
+            If bIsStyleFile Then
                 Dim FileStyles As IList = ReadStylesFromFile(fileInfo.FullName)
                 If FileStyles IsNot Nothing Then
                     For Each tmpStyle As StepInfoStyle In FileStyles
@@ -311,10 +309,10 @@ Public Class ReadWriteStepInfoStyle
                     mgrStyleList = New StepInfoStyleList
                 End If
 
-                Dim style2 As StepInfoStyle
-                For Each style2 In mgrStyleList
-                    If style2.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
-                        mgrStyleList.Remove(style2)
+                Dim pStoredStyle As StepInfoStyle
+                For Each pStoredStyle In mgrStyleList
+                    If pStoredStyle.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
+                        mgrStyleList.Remove(pStoredStyle)
                         Exit For
                     End If
                 Next
@@ -376,8 +374,7 @@ Public Class ReadWriteStepInfoStyle
     ''' <remarks>To keep the style as reserved, the style name cannot be changed from the original, supplied
     ''' reserved style name</remarks>
     Public Overloads Shared Function SaveCustomStylesToFile(ByVal pStyles As StepInfoStyleList) As Boolean
-        Dim sTargetFile As String = StyleManager.CustomStyleFile
-        Return SaveCustomStylesToFile(pStyles, sTargetFile)
+        Return SaveCustomStylesToFile(pStyles, StyleManager.CustomStyleFile)
     End Function
 
     ''' <summary>
@@ -500,10 +497,10 @@ Public Class ReadWriteStepInfoStyle
                     mgrStyleList = New StepInfoStyleList
                 End If
 
-                Dim style2 As StepInfoStyle
-                For Each style2 In mgrStyleList
-                    If style2.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
-                        mgrStyleList.Remove(style2)
+                Dim pStoredStyle As StepInfoStyle
+                For Each pStoredStyle In mgrStyleList
+                    If pStoredStyle.Name.ToLower.CompareTo(pStepInfoStyle.Name.ToLower) = 0 Then
+                        mgrStyleList.Remove(pStoredStyle)
                         Exit For
                     End If
                 Next

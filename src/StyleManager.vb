@@ -151,17 +151,17 @@ Public Class StyleManager
 
             'If the user doesn't have a styles file in their profile folder then check if the user has a TAM v1.3 style file somewhere
             '(also look in the TAM v1.2 and TAM v2.0 folders just in case)
-            For Each asPreviousTamStyleFolder As String In TAMCommon.PreviousTAMs_CurrentUserStylePath
+            For Each sPreviousTamStyleFolder As String In TAMCommon.PreviousTAMs_CurrentUserStylePath
                 ' Each earlier folder has its own Try, so a folder that fails to copy just moves
                 ' the search on. Only the first custom file found is copied.
                 Try
-                    Dim asCustomStylesFile As String = asPreviousTamStyleFolder & "\" & sCustomStyleFile
-                    If System.IO.File.Exists(asCustomStylesFile) Then
+                    Dim sCustomStylesFile As String = sPreviousTamStyleFolder & "\" & sCustomStyleFile
+                    If System.IO.File.Exists(sCustomStylesFile) Then
                         If System.IO.Directory.Exists(TAMCommon.CurrentUserStylePath) = False Then
                             System.IO.Directory.CreateDirectory(TAMCommon.CurrentUserStylePath)
 
                         End If
-                        System.IO.File.Copy(asCustomStylesFile, CustomStyleFile)
+                        System.IO.File.Copy(sCustomStylesFile, CustomStyleFile)
                         Exit For
                     End If
                 Catch ex As Exception
@@ -250,9 +250,9 @@ Public Class StyleManager
     End Function
 
     Private Sub ReadStylesInternal(ByVal sStyleFolder As String, ByVal bAppend As Boolean, ByVal bDisplayMsg As Boolean)
-        Dim dInfoStyle As StepInfoStyle
+        Dim pInfoStyle As StepInfoStyle
         Dim fsStyles As System.IO.FileStream
-        Dim cDuplicates As Boolean
+        Dim bDuplicates As Boolean
         Dim colStyleList As IList
 
         If System.IO.Directory.Exists(sStyleFolder) = False Then
@@ -277,7 +277,7 @@ Public Class StyleManager
         ' if a current style is read from file, if there is an existing style  with the same style name, 
         ' skip the current style and save the duplicate style name and continue
         ' there is a message existing at the end of the loop 
-        cDuplicates = False
+        bDuplicates = False
 
         Dim fiFile As System.IO.FileInfo
         For Each fiFile In diStyleFolder.GetFiles("*." & TaskManagerStyleExt)
@@ -287,15 +287,15 @@ Public Class StyleManager
             Try
                 colStyleList = ReadWriteStepInfoStyle.ReadStylesFromStream(fsStyles)
 
-                For Each dInfoStyle In colStyleList
+                For Each pInfoStyle In colStyleList
                     ' The first style loaded under a name is kept. Later duplicates are dropped
                     ' without being recorded.
-                    If StyleExists(dInfoStyle.Name) Then
+                    If StyleExists(pInfoStyle.Name) Then
                         ' a style with the same name exists
-                        cDuplicates = True
+                        bDuplicates = True
                     Else
-                        dInfoStyle.SetFileName(fiFile.FullName)
-                        Add(dInfoStyle)
+                        pInfoStyle.SetFileName(fiFile.FullName)
+                        Add(pInfoStyle)
                     End If
 
                 Next
@@ -307,7 +307,7 @@ Public Class StyleManager
         Next fiFile
 
         ' if there are duplicate style name, display a messagebox
-        If cDuplicates And bDisplayMsg Then
+        If bDuplicates And bDisplayMsg Then
             MsgBox(My.Resources.sStyleLoadError, MsgBoxStyle.Information, My.Resources.sStyleLoadErrorCaption)
         End If
     End Sub
@@ -341,7 +341,7 @@ Public Class StyleManager
 	''' duplicate when bShowMsg is set.
 	''' </summary>
 	Public Function ReadStyleFile(ByVal sFileName As String, ByVal bOverwrite As Boolean, ByVal bShowMsg As Boolean) As Boolean
-		Dim dInfoStyle As StepInfoStyle
+		Dim pInfoStyle As StepInfoStyle
 		Dim colStyleList As IList
 
 		If IO.File.Exists(sFileName) = False Then
@@ -356,11 +356,11 @@ Public Class StyleManager
 				Me.Log("Exception reading >>'" & sFileName & "'<<. May not be a style file")	' DO NOT LOCALIZE
 				Return False
 			End If
-            For Each dInfoStyle In colStyleList
-                dInfoStyle.SetFileName(sFileName)
+            For Each pInfoStyle In colStyleList
+                pInfoStyle.SetFileName(sFileName)
                 Dim bCanAdd As Boolean = True
                 If bOverwrite = False Then
-                    If StyleExists(dInfoStyle.Name) Then
+                    If StyleExists(pInfoStyle.Name) Then
                         bCanAdd = False
                         If bShowMsg Then
                             MsgBox(My.Resources.sStyleLoadNameError & vbCrLf & vbCrLf & My.Resources.sStyleLoadingError, _
@@ -371,7 +371,7 @@ Public Class StyleManager
                     End If
                 End If
                 If bCanAdd Then
-                    Add(dInfoStyle, True)
+                    Add(pInfoStyle, True)
                 End If
             Next
 
