@@ -228,13 +228,13 @@ Public Class SnapAgentInfoCollection
         ' already cleared this list, so copying replaces the existing entries rather than
         ' adding to them.
         Dim pSourceList As SnapAgentInfoCollection = CType(pStepInfoSource, SnapAgentInfoCollection)
-        Dim pNewCmd As SnapAgentInfo
+        Dim pNewSnapAgent As SnapAgentInfo
 
         ' Each entry is copied as a plain SnapAgentInfo whatever its runtime type.
         ' SnapCommandItemCollection overrides this to keep SnapCommandItem entries.
         For Each pSnapAgent In pSourceList
-            pNewCmd = New SnapAgentInfo(pSnapAgent)
-            Add(pNewCmd)
+            pNewSnapAgent = New SnapAgentInfo(pSnapAgent)
+            Add(pNewSnapAgent)
         Next
 
     End Sub
@@ -506,8 +506,7 @@ Public Class SnapAgentCollectionPropertyDescriptor
     ''' </summary>
     Public Overrides ReadOnly Property Description() As String
         Get
-            Dim sDisplayName As String = Me.DisplayName
-            Return sDisplayName
+            Return Me.DisplayName
         End Get
     End Property
 
