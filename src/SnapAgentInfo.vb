@@ -232,8 +232,7 @@ Public Class SnapAgentChangeStateItemConverter
         ' The list is rebuilt on every call, so the texts are whatever the converter returns at
         ' that moment.
         GetList()
-        Dim svc As TypeConverter.StandardValuesCollection = New TypeConverter.StandardValuesCollection(arrValues)
-        Return svc
+        Return New TypeConverter.StandardValuesCollection(arrValues)
     End Function
 
 
