@@ -23,7 +23,7 @@ Public Class SnapCommandItem
     Public Sub New(ByVal pSnapCmd As SnapCommandItem)
         ' The base copy constructor runs first; CopyStepInfo then repeats the base copy and
         ' adds the guid.
-        MyBase.New(CType(pSnapCmd, SnapAgentInfo))
+        MyBase.New(pSnapCmd)
 
         CopyStepInfo(pSnapCmd)
     End Sub

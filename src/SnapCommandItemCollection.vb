@@ -42,7 +42,7 @@ Public Class SnapCommandItemCollection
         For Each snapCmd In pSourceList
             ' Copying with the SnapCommandItem constructor keeps the subtype and the guid; the
             ' base version would build plain SnapAgentInfo entries.
-            pNewCmd = New SnapCommandItem(CType(snapCmd, SnapCommandItem))
+            pNewCmd = New SnapCommandItem(snapCmd)
             Add(pNewCmd)
         Next
     End Sub
