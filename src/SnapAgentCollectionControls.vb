@@ -56,7 +56,7 @@ Partial Class SnapAgentCollectionEditorDlg
         chkSetAll.Checked = False
         ' Setting Checked to False when it already is raises no CheckedChanged, so the handler is
         ' called directly to disable the combo and the Set button.
-        chkSetAll_CheckedChanged(CType(Nothing, Object), CType(Nothing, EventArgs))
+        chkSetAll_CheckedChanged(Nothing, Nothing)
         cmbValue.SelectedIndex = 0
         PropertyGrid1.SelectedObject = mSnapping
         mbCancelled = False
@@ -65,7 +65,7 @@ Partial Class SnapAgentCollectionEditorDlg
 
     Private Sub btnForm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click, btnClearAll.Click, btnReset.Click, btnCancel.Click, btnSet.Click
         Dim btn As Button = CType(sender, Button)
-        Dim pSnapInfoColl As SnapAgentInfoCollection = CType(Nothing, SnapAgentInfoCollection)
+        Dim pSnapInfoColl As SnapAgentInfoCollection = Nothing
         Dim pSnapInfo As SnapAgentInfo
         Dim pSnapInfo2 As SnapAgentInfo
 
@@ -129,11 +129,11 @@ Partial Class SnapAgentCollectionEditorDlg
     End Sub
 
     Private Sub SnapAgentCollectionEditorDlg_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        Dim pen3 As System.Drawing.Pen
+        Dim pen As System.Drawing.Pen
         Dim nLeft As Integer
         Dim nTop As Integer
 
-        pen3 = New System.Drawing.Pen(Color.Gray, 1.0F)
+        pen = New System.Drawing.Pen(Color.Gray, 1.0F)
         ' The inset is at least 5 pixels, so a DockPadding.Left of 2 gives a line from 5 to Width
         ' - 5.
         If 5 > Me.DockPadding.Left Then
@@ -142,16 +142,16 @@ Partial Class SnapAgentCollectionEditorDlg
             nLeft = Me.DockPadding.Left
         End If
         nTop = Panel7.Top + Panel7.Height
-        e.Graphics.DrawLine(pen3, nLeft, nTop, Me.ClientRectangle.Width - nLeft, nTop)
-        pen3.Dispose()
-        pen3 = Nothing
+        e.Graphics.DrawLine(pen, nLeft, nTop, Me.ClientRectangle.Width - nLeft, nTop)
+        pen.Dispose()
+        pen = Nothing
 
 
         ' A white line one pixel below the gray one gives an etched separator under Panel7.
-        pen3 = New System.Drawing.Pen(Color.White, 1.0F)
-        e.Graphics.DrawLine(pen3, nLeft, nTop + 1, Me.ClientRectangle.Width - nLeft, nTop + 1)
-        pen3.Dispose()
-        pen3 = Nothing
+        pen = New System.Drawing.Pen(Color.White, 1.0F)
+        e.Graphics.DrawLine(pen, nLeft, nTop + 1, Me.ClientRectangle.Width - nLeft, nTop + 1)
+        pen.Dispose()
+        pen = Nothing
 
     End Sub
 
