@@ -357,32 +357,32 @@ Partial Public Class LayerInfo
             Return
         End If
 
-        sBuf.Append(sIndent & "<layer>" & Chr(13) & Chr(10))
-        sBuf.Append(sIndent + StepInfoGlobal.sTab + "<name><![CDATA[" & msName & "]]></name>" & Chr(13) & Chr(10))
+        sBuf.Append(sIndent & "<layer>" & vbCrLf)
+        sBuf.Append(sIndent + StepInfoGlobal.sTab + "<name><![CDATA[" & msName & "]]></name>" & vbCrLf)
 
         If mVisible <> StepInfo.enumChangeState.Unchanged Then
             ' Written as the enum's integer value so PopulateFromWorkflowXmlNode can read it back
             ' with CType.
-            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<visible>" & CInt(mVisible) & "</visible>" & Chr(13) & Chr(10))
+            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<visible>" & CInt(mVisible) & "</visible>" & vbCrLf)
         End If
         If mSelectable <> StepInfo.enumChangeState.Unchanged Then
-            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<selectable>" & CInt(mSelectable) & "</selectable>" & Chr(13) & Chr(10))
+            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<selectable>" & CInt(mSelectable) & "</selectable>" & vbCrLf)
         End If
         If mTOCHighlight <> StepInfo.enumChangeState.Unchanged Then
-            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<TOCHighlight>" & CInt(mTOCHighlight) & "</TOCHighlight>" & Chr(13) & Chr(10))
+            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<TOCHighlight>" & CInt(mTOCHighlight) & "</TOCHighlight>" & vbCrLf)
         End If
 
         If mVertex <> StepInfo.enumChangeState.Unchanged Then
-            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<snap_vertex>" & CInt(mVertex) & "</snap_vertex>" & Chr(13) & Chr(10))
+            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<snap_vertex>" & CInt(mVertex) & "</snap_vertex>" & vbCrLf)
         End If
         If mEdge <> StepInfo.enumChangeState.Unchanged Then
-            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<snap_edge>" & CInt(mEdge) & "</snap_edge>" & Chr(13) & Chr(10))
+            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<snap_edge>" & CInt(mEdge) & "</snap_edge>" & vbCrLf)
         End If
         If mEnd <> StepInfo.enumChangeState.Unchanged Then
-            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<snap_end>" & CInt(mEnd) & "</snap_end>" & Chr(13) & Chr(10))
+            sBuf.Append(sIndent + StepInfoGlobal.sTab + "<snap_end>" & CInt(mEnd) & "</snap_end>" & vbCrLf)
         End If
 
-        sBuf.Append(sIndent & "</layer>" & Chr(13) & Chr(10))
+        sBuf.Append(sIndent & "</layer>" & vbCrLf)
 
     End Sub
 
@@ -392,7 +392,7 @@ Partial Public Class LayerInfo
     Protected Friend Function ToStringInternal(ByVal bClassicSnapping As Boolean) As String
 
         Dim sBuf As System.Text.StringBuilder
-        Dim styleConverter As EnumConverter
+        Dim stateConverter As EnumConverter
 
         'Make sure that something was configured for the layer info otherwise do not write to the string buffer
         If mVisible = StepInfo.enumChangeState.Unchanged And _
@@ -408,36 +408,36 @@ Partial Public Class LayerInfo
 
         sBuf = New System.Text.StringBuilder(256)
         ' EnumConverter yields the enum member name, not the integer stored in XML.
-        styleConverter = New EnumConverter(GetType(StepInfo.enumChangeState))
+        stateConverter = New EnumConverter(GetType(StepInfo.enumChangeState))
 
         sBuf.Append("  " & My.Resources.sStepInfoLayerName & " " & msName)
 
         If mVisible <> StepInfo.enumChangeState.Unchanged Then
             sBuf.Append(vbCrLf & "    " & My.Resources.sStepInfoLayerVisible & " " & _
-                                                        CStr(styleConverter.ConvertTo(mVisible, GetType(String))))
+                                                        CStr(stateConverter.ConvertTo(mVisible, GetType(String))))
         End If
         If mSelectable <> StepInfo.enumChangeState.Unchanged Then
             sBuf.Append(vbCrLf & "    " & My.Resources.sStepInfoLayerSelectable & " " & _
-                                                        CStr(styleConverter.ConvertTo(mSelectable, GetType(String))))
+                                                        CStr(stateConverter.ConvertTo(mSelectable, GetType(String))))
         End If
         If mTOCHighlight <> StepInfo.enumChangeState.Unchanged Then
             sBuf.Append(vbCrLf & "    " & My.Resources.sStepInfoLayerHighlight & " " & _
-                                                        CStr(styleConverter.ConvertTo(mTOCHighlight, GetType(String))))
+                                                        CStr(stateConverter.ConvertTo(mTOCHighlight, GetType(String))))
         End If
         ' Snapping lines are listed only when bClassicSnapping is set. TOC settings are always
         ' listed.
         If bClassicSnapping Then
             If mVertex <> StepInfo.enumChangeState.Unchanged Then
                 sBuf.Append(vbCrLf & "    " & My.Resources.sStepInfoLayerSnapVertex & " " & _
-                                                            CStr(styleConverter.ConvertTo(mVertex, GetType(String))))
+                                                            CStr(stateConverter.ConvertTo(mVertex, GetType(String))))
             End If
             If mEdge <> StepInfo.enumChangeState.Unchanged Then
                 sBuf.Append(vbCrLf & "    " & My.Resources.sStepInfoLayerSnapEdge & " " & _
-                                                             CStr(styleConverter.ConvertTo(mEdge, GetType(String))))
+                                                             CStr(stateConverter.ConvertTo(mEdge, GetType(String))))
             End If
             If mEnd <> StepInfo.enumChangeState.Unchanged Then
                 sBuf.Append(vbCrLf & "    " & My.Resources.sStepInfoLayerSnapEnd & " " & _
-                                                            CStr(styleConverter.ConvertTo(mEnd, GetType(String))))
+                                                            CStr(stateConverter.ConvertTo(mEnd, GetType(String))))
             End If
         End If
 
