@@ -74,7 +74,7 @@ Partial Public Class LayerItemEditorDlg
             ' Index 3 is the snapping entry, matching eSettingAllSnapping. It is removed after
             ' SelectedIndex is set to 0, so the selection stays valid. UsingClassicSnapping must
             ' be set before the form loads for this to take effect.
-            cmbSetting.Items.RemoveAt(3)
+            cmbSetting.Items.RemoveAt(enumSetting.eSettingAllSnapping)
         End If
     End Sub
 
@@ -325,7 +325,7 @@ Partial Public Class LayerItemEditorDlg
                 lvwLayers.Items.Add(New ListViewItem(itemIn.Name))
             End If
             If Not mdictSelLayerInfo.Contains(itemIn.Name.ToLower) Then
-                mdictSelLayerInfo.Add(CType(itemIn, LayerInfo).Name.ToLower, New LayerInfo(CType(itemIn, LayerInfo)))
+                mdictSelLayerInfo.Add(itemIn.Name.ToLower, New LayerInfo(itemIn))
             End If
         Next
 
@@ -376,7 +376,7 @@ Partial Public Class LayerItemEditorDlg
         'If there are checked layers, ask before switching
         If miPrevDataFrameSelIndex > -1 Then
             If lvwLayers.CheckedItems.Count > 0 Then
-                Dim eRes As MsgBoxResult = MsgBox(My.Resources.sLayerEditorSwitchDataFrame, MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel, My.Resources.sLayerEditorSwitchDataFrameCaption)
+                Dim eRes As MsgBoxResult = MsgBox(My.Resources.sLayerEditorSwitchDataFrame, MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, My.Resources.sLayerEditorSwitchDataFrameCaption)
                 If eRes <> MsgBoxResult.Yes Then
                     'Reset to previous selection
                     mbBusyWithEvent = True
@@ -407,11 +407,11 @@ Partial Public Class LayerItemEditorDlg
         ' The grid shows only the properties that carry the given attribute, so the snapping
         ' fields depend on the snapping mode.
         If mbUsingClassicSnapping Then
-            Dim [lib]() As System.Attribute = {New ClassicSnappingAttribute()}
-            attributes = New System.ComponentModel.AttributeCollection([lib])
+            Dim arrAttributes() As System.Attribute = {New ClassicSnappingAttribute()}
+            attributes = New System.ComponentModel.AttributeCollection(arrAttributes)
         Else
-            Dim [lib]() As System.Attribute = {New AlwaysVisibleAttribute()}
-            attributes = New System.ComponentModel.AttributeCollection([lib])
+            Dim arrAttributes() As System.Attribute = {New AlwaysVisibleAttribute()}
+            attributes = New System.ComponentModel.AttributeCollection(arrAttributes)
         End If
 
         If lvwLayers.SelectedItems.Count > 1 Then
