@@ -58,7 +58,7 @@ Public Class LayerItemEditor
         edtSLL.Dispose()
         edtSLL = Nothing
 
-        Return CType(sll, System.Object)
+        Return sll
 
     End Function
 
