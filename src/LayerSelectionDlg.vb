@@ -153,11 +153,11 @@ Partial Friend Class LayerSelectionDlg
             End If
 
             'Retrieve the item from the left
-            Dim str As String = CStr(lstSource.Items.Item(lstSource.SelectedIndex))
+            Dim sLayerName As String = CStr(lstSource.Items.Item(lstSource.SelectedIndex))
             'Remove it from the left
             lstSource.Items.RemoveAt(lstSource.SelectedIndex)
             'Add it to the right
-            lstTarget.SelectedIndex = lstTarget.Items.Add(str)
+            lstTarget.SelectedIndex = lstTarget.Items.Add(sLayerName)
         End If
     End Sub
 
@@ -170,8 +170,7 @@ Partial Friend Class LayerSelectionDlg
     Public Function GetSelectedLayers() As IList
         ' ArrayList copies the items, so the returned list stays unchanged if the dialog's
         ' lists change later.
-        Dim selectedLayers As New ArrayList(lstSelectedLayers.Items())
-        Return selectedLayers
+        Return New ArrayList(lstSelectedLayers.Items())
     End Function
 
 #End Region
