@@ -37,9 +37,8 @@ System.ComponentModel.ITypeDescriptorContext) _
 As System.ComponentModel.TypeConverter.StandardValuesCollection
     ' Create a new StandardValuesCollection of our values.
     GetDataFrameNames()
-    Dim svc As New TypeConverter.StandardValuesCollection(arrValues)
     'we want the dropdown list to show
-    Return svc
+    Return New TypeConverter.StandardValuesCollection(arrValues)
   End Function 'GetStandardValues
 
   ''' <summary>
@@ -243,15 +242,15 @@ Partial Public Class DescriptionItem
     ' <description>, while "...\fs17 \b Hi\b0\par}" writes both elements.
     If msDescriptionRTF.Length > 0 Then
       Dim bWriteRTF As Boolean = False
-      If (msDescriptionRTF.StartsWith("{\rtf1\ansi\ansicpg1252\deff0\deflang1033{\fonttbl{\f0\fnil\fcharset0 Microsoft Sans Serif;}}" & ChrW(13) & ChrW(10) & "\viewkind4\uc1\pard\f0\fs17")) Then
+      If (msDescriptionRTF.StartsWith("{\rtf1\ansi\ansicpg1252\deff0\deflang1033{\fonttbl{\f0\fnil\fcharset0 Microsoft Sans Serif;}}" & vbCrLf & "\viewkind4\uc1\pard\f0\fs17")) Then
         If (msDescriptionRTF.Contains("\b0") Or msDescriptionRTF.Contains("\i0") Or msDescriptionRTF.Contains("\ulnone") Or msDescriptionRTF.Contains("\strike0") _
          Or msDescriptionRTF.Contains("\qc") Or msDescriptionRTF.Contains("\qr") Or msDescriptionRTF.Contains("\cf0")) Then
           bWriteRTF = True
         Else
           ' The header is removed first so its own \fs17 is not counted. Any \fs left over means
           ' a size change.
-          Dim msDescRemainder As String = msDescriptionRTF.Replace("{\rtf1\ansi\ansicpg1252\deff0\deflang1033{\fonttbl{\f0\fnil\fcharset0 Microsoft Sans Serif;}}" & ChrW(13) & ChrW(10) & "\viewkind4\uc1\pard\f0\fs17", "")
-          If (msDescRemainder.Contains("\fs")) Then
+          Dim sDescRemainder As String = msDescriptionRTF.Replace("{\rtf1\ansi\ansicpg1252\deff0\deflang1033{\fonttbl{\f0\fnil\fcharset0 Microsoft Sans Serif;}}" & vbCrLf & "\viewkind4\uc1\pard\f0\fs17", "")
+          If (sDescRemainder.Contains("\fs")) Then
             bWriteRTF = True
           End If
         End If
@@ -302,8 +301,8 @@ Partial Public Class DescriptionItem
   Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
     ' obj must be a DescriptionItem; Nothing or another type throws. Ordering uses the
     ' lower-cased plain text, so formatting and case do not affect it.
-    Dim possiblyThis As DescriptionItem = CType(obj, DescriptionItem)
-    Return Me.ToStringInternal.ToLower.CompareTo(possiblyThis.ToStringInternal.ToLower)
+    Dim pOtherItem As DescriptionItem = CType(obj, DescriptionItem)
+    Return Me.ToStringInternal.ToLower.CompareTo(pOtherItem.ToStringInternal.ToLower)
   End Function
 
   'this is the internal string used for sorting and indexing
