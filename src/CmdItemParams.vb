@@ -28,7 +28,7 @@ Public Class CmdItemParams
 
 #Region "Members"
     ReadOnly mInvalidChars() As Char
-    Private mStyle As enumParameterDialogEditStyle = CType(0, enumParameterDialogEditStyle)
+    Private mStyle As enumParameterDialogEditStyle = enumParameterDialogEditStyle.None
     Private msParamValues As String = ""
     Private msParams As String
     Private msText As String = ""
@@ -75,9 +75,9 @@ Public Class CmdItemParams
 
 
     Private Sub CmdItemParams_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim c, idx, n, m As Integer
+        Dim c, idx, m As Integer
         Dim item As ParamItem
-        Dim lp As GroupBox = Nothing
+        Dim grpParam As GroupBox = Nothing
         Dim p As Int32
         Dim param As String
         Dim values(), items() As String
@@ -87,7 +87,7 @@ Public Class CmdItemParams
         idx = -1
         Select Case mStyle
             Case enumParameterDialogEditStyle.DROPDOWN
-                lp = grpParamDropDown
+                grpParam = grpParamDropDown
                 'create dropdown choices list from parameters
                 values = msParamValues.Split(";".ToCharArray)
                 For Each param In values
@@ -112,7 +112,7 @@ Public Class CmdItemParams
                 End If
                 If msText.Length > 0 Then lblDropDown.Text = msText
             Case enumParameterDialogEditStyle.LIST
-                lp = grpParamList
+                grpParam = grpParamList
                 id = ""
                 ' Entries containing this id are left out of the list. Which id is used depends on
                 ' UsingEditTemplates.
@@ -145,7 +145,7 @@ Public Class CmdItemParams
                 End If
                 If msText.Length > 0 Then lblList.Text = msText
             Case enumParameterDialogEditStyle.FILE
-                lp = grpParamBrowse
+                grpParam = grpParamBrowse
                 chkAppParams.Enabled = False
                 values = msParams.Split(";".ToCharArray)
                 c = values.Length
@@ -158,7 +158,7 @@ Public Class CmdItemParams
                 End If
                 If msText.Length > 0 Then lblBrowse.Text = msText
             Case enumParameterDialogEditStyle.FILEWITHADDITIONALPARAMS
-                lp = grpParamBrowse
+                grpParam = grpParamBrowse
                 chkAppParams.Enabled = True
                 values = msParams.Split(";".ToCharArray)
                 ' Three or more parts match neither case, so the fields keep their designer
@@ -177,19 +177,19 @@ Public Class CmdItemParams
             ' Any style not handled above, including the default value 0 unless it equals a listed
             ' style, gets the free-text editor.
             Case Else
-                lp = grpParamOther
+                grpParam = grpParamOther
                 txtParamsOther.Text = msParams
                 If msText.Length > 0 Then lblOther.Text = msText
         End Select
         ' The chosen group box is moved out of its tab page onto the form itself, so only that one
         ' editor shows. The form height is the group's height plus 110 to leave room above and
         ' below it.
-        lp.Visible = True
-        Me.Height = lp.Height + 110
-        lp.Parent = Me
-        lp.Left = 4
-        lp.Top = 45
-        lp.Width = 535
+        grpParam.Visible = True
+        Me.Height = grpParam.Height + 110
+        grpParam.Parent = Me
+        grpParam.Left = 4
+        grpParam.Top = 45
+        grpParam.Width = 535
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
