@@ -131,7 +131,7 @@ Public Class GPItemEditorDlg
 
             Dim lvwItem As ListViewItem
             For Each lvwItem In lvwGPItems.Items
-                marrSelectedGPItems.Add((lvwItem.Tag))
+                marrSelectedGPItems.Add(lvwItem.Tag)
             Next lvwItem
         End If
 
@@ -247,10 +247,10 @@ Public Class GPItemEditorDlg
 
     Public Sub AddGPItems(ByVal listToolboxes As IList)
 
-        Dim gpItem As Object
-        For Each gpItem In listToolboxes
-            AddGPItem(CType(gpItem, GPItemToolboxConfig))
-        Next gpItem
+        Dim tbxItem As Object
+        For Each tbxItem In listToolboxes
+            AddGPItem(CType(tbxItem, GPItemToolboxConfig))
+        Next tbxItem
 
     End Sub
 
@@ -372,7 +372,7 @@ Public Class GPItemEditorDlg
         End If
         Dim foundNode As TreeNode = Nothing
         Dim node As TreeNode
-        If sCategory.IndexOf(New [String]("\".ToCharArray())) < 0 Then
+        If sCategory.IndexOf("\") < 0 Then
             'look for node with this category name
             For Each node In collNodes
                 If node.Text.ToLower.CompareTo(sCategory.ToLower) = 0 Then
@@ -481,7 +481,6 @@ Public Class GPItemEditorDlg
         tvwTools.Nodes.Clear()
         btnDescription.Enabled = False
         Dim de As DictionaryEntry
-        Dim iSelTaskIndex As Integer = -1
         Dim gpTbx As GPItemToolboxConfig = Nothing
         For Each de In mdictGPItems
             gpTbx = CType(de.Value, GPItemToolboxConfig)
