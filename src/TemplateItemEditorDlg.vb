@@ -284,20 +284,20 @@ Public Class TemplateItemEditorDlg
             Return
         End If
 
-        Dim pFound As Boolean = False
+        Dim bFound As Boolean = False
 
         Dim pIndex As Integer
         Dim pConstructionTool As ConstructionToolItemConfig
         For pIndex = 0 To lstTools.Items.Count - 1
             pConstructionTool = DirectCast(lstTools.Items(pIndex), ConstructionToolItemConfig)
             If pConstructionTool.msGuid.ToLower.CompareTo(sGuid.ToLower) = 0 Then
-                pFound = True
+                bFound = True
                 Exit For
             End If
         Next
 
         ' pIndex is meaningful only when found; after a full loop it equals Items.Count.
-        If pFound Then
+        If bFound Then
             lstTools.SelectedItem = lstTools.Items.Item(pIndex)
         End If
 
