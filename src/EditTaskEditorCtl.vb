@@ -40,7 +40,7 @@ Partial Public Class EditTaskEditorCtl
 
     While enm.MoveNext()
       pEtConfig = CType(enm.Current, EditTaskCategoryConfig)
-      tnCategory = tvwEditTask.Nodes.Add(CType(pEtConfig.Category, String))
+      tnCategory = tvwEditTask.Nodes.Add(pEtConfig.Category)
       enmEditTask = pEtConfig.EditTasks.GetEnumerator
 
       While (enmEditTask.MoveNext)
