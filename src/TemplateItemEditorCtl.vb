@@ -82,8 +82,8 @@ Partial Public Class TemplateItemEditorCtl
 
                 If Not targetNode.Tag Is Nothing Then
                     Try
-                        Dim pTemp As CompositeTemplateItemConfig = CType(targetNode.Tag, CompositeTemplateItemConfig)
-                        Dim slTemplates As System.Collections.Specialized.StringCollection = pTemp.Templates
+                        Dim pCompositeTemplate As CompositeTemplateItemConfig = CType(targetNode.Tag, CompositeTemplateItemConfig)
+                        Dim slTemplates As System.Collections.Specialized.StringCollection = pCompositeTemplate.Templates
                         Dim sTemplate As String = ""
                         Dim sDisp As String = ""
                         For Each sTemplate In slTemplates
@@ -129,7 +129,7 @@ Partial Public Class TemplateItemEditorCtl
     Public Sub PopulateLayerListWithLayers(ByVal pLayers As ICollection, ByVal pCompositeTemplates As ICollection, ByVal sText As String)
 
         Dim categoryNode As System.Windows.Forms.TreeNode
-        Dim layerNode As System.Windows.Forms.TreeNode
+        Dim templateNode As System.Windows.Forms.TreeNode
 
         mLayers = pLayers
         ' SelectionMade starts over each time the list is rebuilt.
@@ -167,12 +167,12 @@ Partial Public Class TemplateItemEditorCtl
 
 						If (sText.Length > 0) Then
 							If tempLayerTemplate.TemplateName.ToLower.Contains(sText.ToLower()) Or bNodeMatched Then
-								layerNode = categoryNode.Nodes.Add(tempLayerTemplate.TemplateName, tempLayerTemplate.TemplateName)
-								layerNode.Tag = tempLayerTemplate
+								templateNode = categoryNode.Nodes.Add(tempLayerTemplate.TemplateName, tempLayerTemplate.TemplateName)
+								templateNode.Tag = tempLayerTemplate
 							End If
 						Else
-							layerNode = categoryNode.Nodes.Add(tempLayerTemplate.TemplateName, tempLayerTemplate.TemplateName)
-							layerNode.Tag = tempLayerTemplate
+							templateNode = categoryNode.Nodes.Add(tempLayerTemplate.TemplateName, tempLayerTemplate.TemplateName)
+							templateNode.Tag = tempLayerTemplate
 						End If
 					Next
 				End If
@@ -193,8 +193,8 @@ Partial Public Class TemplateItemEditorCtl
             While (valueEnumerator.MoveNext)
                 Dim pCompositeTemplate As CompositeTemplateItemConfig = CType(valueEnumerator.Current, CompositeTemplateItemConfig)
                 If (pCompositeTemplate.TemplateName.ToLower.Contains(sText.ToLower)) Then
-                    layerNode = categoryNode.Nodes.Add(pCompositeTemplate.TemplateName, pCompositeTemplate.TemplateName)
-                    layerNode.Tag = pCompositeTemplate
+                    templateNode = categoryNode.Nodes.Add(pCompositeTemplate.TemplateName, pCompositeTemplate.TemplateName)
+                    templateNode.Tag = pCompositeTemplate
                     bTemplatesAdded = True
                 End If
             End While
