@@ -115,7 +115,7 @@ Partial Friend Class LayerSelectionDlg
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' -----------------------------------------------------------------------------
-    Private Sub btn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click, btnCancel.Click, btnLeft.Click, btnOK.Click, btnRight.Click
+    Private Sub btn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click, btnLeft.Click, btnOK.Click, btnRight.Click
         ' The handler is wired only to buttons, so the cast cannot fail here.
         Dim btn As Button = CType(sender, Button)
 

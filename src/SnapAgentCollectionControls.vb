@@ -10,9 +10,9 @@ Imports System.Windows.Forms
 ''' </summary>
 ''' <remarks>This class is a bit funky.  It does not simply expose one property "Snapping" and
 ''' use it for deliverying snapping information both in and out.  Instead, when the dialog is
-''' Activated, the input information is loaded from Mystapping object into a deterministic pool
+''' Activated, the input information is loaded from the given Snapping object into a deterministic pool
 ''' of UI objects, mSnapping.  If the user then clicks OK, the information is copied from the
-''' mSnapping back to Mystapping object.  The downside is that if the UI is modified, the object
+''' mSnapping back to the caller.  The downside is that if the UI is modified, the object
 ''' model and the UI has to be
 ''' kept in sync.  The upside is it allows the workflow to discern between all-but-one
 ''' Unchanged (which was what it was previously set to) and all Unchanged (which is the
